@@ -1,0 +1,57 @@
+Partial Class F_Pipe
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents cmbPipeStyle As System.Windows.Forms.ComboBox
+    Friend WithEvents cmbStructureStyle As System.Windows.Forms.ComboBox
+    Friend WithEvents ToolStrip1 As System.Windows.Forms.ToolStrip
+    Friend WithEvents cmbNetwork As System.Windows.Forms.ToolStripComboBox
+    Friend WithEvents ToolStripLabel1 As System.Windows.Forms.ToolStripLabel
+    Friend WithEvents StatusStrip1 As System.Windows.Forms.StatusStrip
+    Friend WithEvents lblStatus As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents TableLayoutPanel1 As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents TableLayoutPanel2 As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents GroupBox3 As System.Windows.Forms.GroupBox
+    Friend WithEvents GroupBox4 As System.Windows.Forms.GroupBox
+    Friend WithEvents TableLayoutPanel3 As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents TableLayoutPanel4 As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents GroupBox5 As System.Windows.Forms.GroupBox
+    Friend WithEvents cmbPipeSize As System.Windows.Forms.ComboBox
+    Friend WithEvents cmbStructSize As System.Windows.Forms.ComboBox
+    Friend WithEvents grdPipe As System.Windows.Forms.DataGridView
+    Friend WithEvents grdStruct As System.Windows.Forms.DataGridView
+    Friend WithEvents ToolStripSeparator2 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripLabel2 As System.Windows.Forms.ToolStripLabel
+    Friend WithEvents cmbPView As System.Windows.Forms.ToolStripComboBox
+    Friend WithEvents ToolStripLabel3 As System.Windows.Forms.ToolStripLabel
+    Friend WithEvents cmbSurfase As System.Windows.Forms.ToolStripComboBox
+    Friend WithEvents tsMagic As System.Windows.Forms.ToolStripSplitButton
+    Friend WithEvents ToolStripSeparator3 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripMenuItem1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem2 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator4 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripMenuItem3 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem4 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem5 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator5 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripMenuItem6 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator6 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripMenuItem7 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ПоменятьСемействоИРазмерКолодцевToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ВыбратьНаЧертежеToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator7 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents tsProgress As System.Windows.Forms.ToolStripProgressBar
+    Friend WithEvents ВыделитьToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents КолодецToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ТрубуToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents cmsPipe As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents pViev As ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator9 As ToolStripSeparator
+    Friend WithEvents pSurf As ToolStripMenuItem
+    Friend WithEvents pDeth As ToolStripMenuItem
+    Friend WithEvents pRevers As ToolStripMenuItem
+    Friend WithEvents pFemaly As ToolStripMenuItem
+    Friend WithEvents cmsStruct As ContextMenuStrip
+    Friend WithEvents cSelect As ToolStripMenuItem
+    Friend WithEvents cView As ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator10 As ToolStripSeparator
+End Class

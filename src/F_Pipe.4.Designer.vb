@@ -1,0 +1,65 @@
+Partial Class F_Pipe
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents ToolStripSeparator8 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents НазначитьТрассуToolStripMenuItem1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator14 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripSeparator18 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents СортироватьИменаКолодцевToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents GroupBox7 As System.Windows.Forms.GroupBox
+    Friend WithEvents GroupBox6 As System.Windows.Forms.GroupBox
+    Friend WithEvents cmbPstyle As System.Windows.Forms.ComboBox
+    Friend WithEvents GroupBox8 As System.Windows.Forms.GroupBox
+    Friend WithEvents cmbSstyle As System.Windows.Forms.ComboBox
+    Friend WithEvents ПоменятьСтильToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ПоменятьСтильКолодцаToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator19 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents УдалитьСетьToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents УдалитьПоверхностьToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator20 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ОтправитьВВыборкуЖбЭлементовToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents НазначитьИменаКолодцевToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents grpKolCount As System.Windows.Forms.GroupBox
+    Friend WithEvents btnKolRename As System.Windows.Forms.Button
+    Friend WithEvents txtKolMask As System.Windows.Forms.TextBox
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents grpPointCount As System.Windows.Forms.GroupBox
+    Friend WithEvents btnPointRename As System.Windows.Forms.Button
+    Friend WithEvents txtPointMask As System.Windows.Forms.TextBox
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents grpUgolCount As System.Windows.Forms.GroupBox
+    Friend WithEvents btnUgolRename As System.Windows.Forms.Button
+    Friend WithEvents txtUgolMask As System.Windows.Forms.TextBox
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents TabControl1 As System.Windows.Forms.TabControl
+    Friend WithEvents TabPage1 As System.Windows.Forms.TabPage
+    Friend WithEvents TabPage2 As System.Windows.Forms.TabPage
+    Friend WithEvents TabPage3 As System.Windows.Forms.TabPage
+    Friend WithEvents TableLayoutPanel6 As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents TableLayoutPanel5 As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents tsUpdate As System.Windows.Forms.ToolStripButton
+    Friend WithEvents grdLabel As System.Windows.Forms.DataGridView
+    Friend WithEvents PipeL As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents StructL As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents cmsLabel As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents cLabel As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ВыбратьАналогToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents colIDL As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents colDescript As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents colNameL As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents colStartPointL As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents txtKolNumb As System.Windows.Forms.TextBox
+    Friend WithEvents Label4 As System.Windows.Forms.Label
+    Friend WithEvents txtMK2 As System.Windows.Forms.TextBox
+    Friend WithEvents rbtnKol4 As System.Windows.Forms.RadioButton
+    Friend WithEvents txtMK4 As System.Windows.Forms.TextBox
+    Friend WithEvents rbtnKol3 As System.Windows.Forms.RadioButton
+    Friend WithEvents txtMK3 As System.Windows.Forms.TextBox
+    Friend WithEvents txtMK1 As System.Windows.Forms.TextBox
+    Friend WithEvents rbtnKol2 As System.Windows.Forms.RadioButton
+    Friend WithEvents rbtnKol1 As System.Windows.Forms.RadioButton
+    Friend WithEvents chkKol As System.Windows.Forms.CheckBox
+    Friend WithEvents txtUgolVal As System.Windows.Forms.TextBox
+    Friend WithEvents Label6 As System.Windows.Forms.Label
+
+End Class
