@@ -1,0 +1,93 @@
+' Stand-in of the CAD host's application API (Autodesk.AutoCAD.ApplicationServices): the
+' application, its documents and the dialogs it shows. StandIn.HostSession drives it.
+Imports Autodesk.AutoCAD.DatabaseServices
+Imports Autodesk.AutoCAD.EditorInput
+Imports System.Windows.Forms
+
+Namespace Autodesk.AutoCAD.ApplicationServices
+
+    Public Class DocumentLock
+        Implements IDisposable
+        Public Sub Dispose() Implements IDisposable.Dispose
+        End Sub
+    End Class
+
+    Public Class Document
+        Public ReadOnly Property Database As Database
+        Public ReadOnly Property Editor As Editor
+        Public Property Name As String
+        Public Sub New(db As Database, name As String)
+            Database = db : Me.Name = name
+            Editor = New Editor(Me)
+        End Sub
+        Public Function LockDocument() As DocumentLock
+            Return New DocumentLock()
+        End Function
+        ''' <summary>Queues the text in front of the input, as if typed; a space or newline ends a word.</summary>
+        Public Sub SendStringToExecute(command As String, activate As Boolean, wrapUpInactiveDoc As Boolean, echoCommand As Boolean)
+            StandIn.HostSession.Send(command)
+        End Sub
+    End Class
+
+    Public Class DocumentCollection
+        Implements IEnumerable
+        Friend ReadOnly Docs As New List(Of Document)
+        Public Property MdiActiveDocument As Document
+        Public ReadOnly Property Count As Integer
+            Get
+                Return Docs.Count
+            End Get
+        End Property
+        Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
+            Return Docs.GetEnumerator()
+        End Function
+    End Class
+
+    Public Class Application
+        Public Shared ReadOnly Property DocumentManager As DocumentCollection
+            Get
+                Return Core.Application.DocumentManager
+            End Get
+        End Property
+        ''' <summary>Shows the form without waiting; the host keeps pumping its messages.</summary>
+        Public Shared Sub ShowModelessDialog(form As Form)
+            form.Show()
+        End Sub
+        Public Shared Sub ShowModelessDialog(owner As IWin32Window, form As Form)
+            form.Show()
+        End Sub
+        Public Shared Function ShowModalDialog(form As Form) As DialogResult
+            Return form.ShowDialog()
+        End Function
+        Public Shared Sub ShowAlertDialog(message As String)
+            Core.Application.ShowAlertDialog(message)
+        End Sub
+        Public Shared Function GetSystemVariable(name As String) As Object
+            Return Core.Application.GetSystemVariable(name)
+        End Function
+    End Class
+
+End Namespace
+
+Namespace Autodesk.AutoCAD.ApplicationServices.Core
+
+    Public Class Application
+        Public Shared ReadOnly Property DocumentManager As New DocumentCollection()
+        Public Shared Event Idle As EventHandler
+        Friend Shared Sub RaiseIdle()
+            RaiseEvent Idle(Nothing, EventArgs.Empty)
+        End Sub
+        ''' <summary>The alert box prints its text, so that a scripted session never waits on it.</summary>
+        Public Shared Sub ShowAlertDialog(message As String)
+            StandIn.HostSession.Print(vbLf & "[ALERT] " & message)
+        End Sub
+        Private Shared ReadOnly SysVars As New Dictionary(Of String, Object)(StringComparer.OrdinalIgnoreCase) From {{"CVPORT", 2}}
+        Public Shared Function GetSystemVariable(name As String) As Object
+            Return SysVars(name)
+        End Function
+        Public Shared Sub SetSystemVariable(name As String, value As Object)
+            SysVars(name) = value
+        End Sub
+    End Class
+
+End Namespace

@@ -1,0 +1,113 @@
+' Stand-in of the CAD host's colours, transient graphics and palette windows
+' (Autodesk.AutoCAD.Colors, .GraphicsInterface, .Windows).
+Imports Autodesk.AutoCAD.DatabaseServices
+Imports System.Windows.Forms
+
+Namespace Autodesk.AutoCAD.Colors
+
+    Public Enum ColorMethod
+        ByBlock = 193
+        ByLayer = 192
+        ByColor = 194
+        ByAci = 195
+        None = 200
+    End Enum
+
+    ''' <summary>An AutoCAD Color Index colour.</summary>
+    Public Class Color
+        Public ReadOnly Property ColorIndex As Short
+        Public ReadOnly Property ColorMethod As ColorMethod
+        Private Sub New(method As ColorMethod, index As Short)
+            ColorMethod = method : ColorIndex = index
+        End Sub
+        Public Shared Function FromColorIndex(method As ColorMethod, index As Short) As Color
+            Return New Color(method, index)
+        End Function
+    End Class
+
+End Namespace
+
+Namespace Autodesk.AutoCAD.GraphicsInterface
+
+    Public Class Drawable
+        Inherits RXObject
+    End Class
+
+    Public Enum TransientDrawingMode
+        DirectShortTerm = 0
+        Highlight = 1
+        DirectTopmost = 2
+        Main = 3
+        Contrast = 4
+    End Enum
+
+    ''' <summary>Keeps the temporary graphics shown over the drawing; they never enter the database.</summary>
+    Public Class TransientManager
+        Public Shared ReadOnly Property CurrentTransientManager As New TransientManager()
+        Public ReadOnly Property Transients As New List(Of Drawable)
+        Public Function AddTransient(d As Drawable, mode As TransientDrawingMode, subDrawingMode As Integer, viewportNumbers As IntegerCollection) As Boolean
+            Transients.Add(d)
+            Return True
+        End Function
+        Public Function EraseTransient(d As Drawable, viewportNumbers As IntegerCollection) As Boolean
+            Return Transients.Remove(d)
+        End Function
+        Public Sub UpdateTransient(d As Drawable, viewportNumbers As IntegerCollection)
+        End Sub
+    End Class
+
+End Namespace
+
+Namespace Autodesk.AutoCAD.Windows
+
+    ''' <summary>A dockable palette window: a WinForms form holding one tab per added control.</summary>
+    Public Class PaletteSet
+        Private ReadOnly form As New Form()
+        Private ReadOnly tabs As New TabControl() With {.Dock = DockStyle.Fill}
+        Public Sub New(name As String)
+            form.Text = name
+            form.Controls.Add(tabs)
+            form.Size = New Drawing.Size(420, 600)
+        End Sub
+        Public Property Name As String
+            Get
+                Return form.Text
+            End Get
+            Set(value As String)
+                form.Text = value
+            End Set
+        End Property
+        Public Sub Add(name As String, control As Control)
+            Dim page As New TabPage(name)
+            control.Dock = DockStyle.Fill
+            page.Controls.Add(control)
+            tabs.TabPages.Add(page)
+        End Sub
+        Public Property Visible As Boolean
+            Get
+                Return form.Visible
+            End Get
+            Set(value As Boolean)
+                form.Visible = value
+            End Set
+        End Property
+        Public Property Size As Drawing.Size
+            Get
+                Return form.Size
+            End Get
+            Set(value As Drawing.Size)
+                form.Size = value
+            End Set
+        End Property
+        Public Property Style As Integer
+        Public Property Dock As Integer
+        Public Property KeepFocus As Boolean
+        Public Property DockEnabled As Integer
+        Public ReadOnly Property Count As Integer
+            Get
+                Return tabs.TabPages.Count
+            End Get
+        End Property
+    End Class
+
+End Namespace
