@@ -77,7 +77,7 @@ Namespace Autodesk.Civil.DatabaseServices
 
     <DxfName("AECC_COGO_POINT")>
     Partial Public Class CogoPoint
-        Inherits AutoCAD.DatabaseServices.Entity
+        Inherits Entity
         Public ReadOnly Property PointNumber As UInteger
             Get
                 Return GetField("PointNumber", 0UI)
@@ -196,7 +196,7 @@ Namespace Autodesk.Civil.DatabaseServices
 
     ''' <summary>A part of a pipe network.</summary>
     Partial Public Class Part
-        Inherits AutoCAD.DatabaseServices.Entity
+        Inherits Entity
         Public Property Name As String
             Get
                 Return GetField("Name", "")
