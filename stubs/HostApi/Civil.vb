@@ -194,9 +194,9 @@ Namespace Autodesk.Civil.DatabaseServices
         End Property
     End Class
 
-    ''' <summary>A part of a pipe network.</summary>
-    Partial Public Class Part
-        Inherits Entity
+    ''' <summary>A civil object: its name, description and style.</summary>
+    Partial Public Class Entity
+        Inherits Aec.DatabaseServices.Entity
         Public Property Name As String
             Get
                 Return GetField("Name", "")
@@ -205,20 +205,59 @@ Namespace Autodesk.Civil.DatabaseServices
                 SetField("Name", value)
             End Set
         End Property
+        Public Property Description As String
+            Get
+                Return GetField("Description", "")
+            End Get
+            Set(value As String)
+                SetField("Description", value)
+            End Set
+        End Property
+        Public Property StyleId As ObjectId
+            Get
+                Return IdField("StyleId")
+            End Get
+            Set(value As ObjectId)
+                SetField("StyleId", value)
+            End Set
+        End Property
+        ''' <summary>The name of the style at StyleId; empty without one.</summary>
+        Public Property StyleName As String
+            Get
+                If StyleId.IsNull Then Return ""
+                Return CType(StyleId.Open(False), Styles.StyleBase).Name
+            End Get
+            Set(value As String)
+                Dim st = Db.IdsOf(Of Styles.StyleBase)().FirstOrDefault(Function(i) CType(i.Open(False), Styles.StyleBase).Name = value)
+                If st.IsNull Then Throw New ArgumentException("No style named " & value)
+                StyleId = st
+            End Set
+        End Property
+    End Class
+
+    ''' <summary>A part of a pipe network.</summary>
+    Partial Public Class Part
+        Inherits Entity
     End Class
 
     <DxfName("AECC_PIPE")>
     Partial Public Class Pipe
         Inherits Part
-        Public ReadOnly Property StartPoint As Point3d
+        Public Property StartPoint As Point3d
             Get
                 Return GetField("StartPoint", Point3d.Origin)
             End Get
+            Set(value As Point3d)
+                SetField("StartPoint", value)
+            End Set
         End Property
-        Public ReadOnly Property EndPoint As Point3d
+        Public Property EndPoint As Point3d
             Get
                 Return GetField("EndPoint", Point3d.Origin)
             End Get
+            Set(value As Point3d)
+                SetField("EndPoint", value)
+            End Set
         End Property
         Public ReadOnly Property InnerDiameterOrWidth As Double
             Get
@@ -228,6 +267,45 @@ Namespace Autodesk.Civil.DatabaseServices
         Protected Friend Overrides Function ShapePoints() As IEnumerable(Of Point3d)
             Return {StartPoint, EndPoint}
         End Function
+    End Class
+
+    ''' <summary>A structure (manhole, inlet) of a pipe network, at its Position.</summary>
+    <DxfName("AECC_STRUCTURE")>
+    Partial Public Class [Structure]
+        Inherits Part
+        Public Property Position As Point3d
+            Get
+                Return GetField("Position", Point3d.Origin)
+            End Get
+            Set(value As Point3d)
+                SetField("Position", value)
+            End Set
+        End Property
+        Public ReadOnly Property Location As Point3d
+            Get
+                Return Position
+            End Get
+        End Property
+        Protected Friend Overrides Function ShapePoints() As IEnumerable(Of Point3d)
+            Return {Position}
+        End Function
+    End Class
+
+End Namespace
+
+Namespace Autodesk.Civil.DatabaseServices.Styles
+
+    ''' <summary>A named style in the drawing.</summary>
+    Partial Public Class StyleBase
+        Inherits DBObject
+        Public Property Name As String
+            Get
+                Return GetField("Name", "")
+            End Get
+            Set(value As String)
+                SetField("Name", value)
+            End Set
+        End Property
     End Class
 
 End Namespace

@@ -6,9 +6,6 @@ Namespace Autodesk.Civil
     Public Class PointNotOnEntityException
         Inherits System.Exception
     End Class
-    Public Class SurfaceException
-        Inherits System.Exception
-    End Class
 End Namespace
 Namespace Autodesk.Aec.DatabaseServices
     Partial Public Class Entity
@@ -24,9 +21,6 @@ Namespace Autodesk.Civil.DatabaseServices
         Pipe = 1
         [Structure] = 2
     End Enum
-    Partial Public Class Entity
-        Inherits Aec.DatabaseServices.Entity
-    End Class
     Partial Public Class Feature
         Inherits Entity
     End Class
@@ -59,17 +53,6 @@ Namespace Autodesk.Civil.DatabaseServices
     Partial Public Class Network
         Inherits Entity
     End Class
-    Partial Public Class [Structure]
-        Inherits Part
-    End Class
-    Partial Public Class Surface
-        Inherits Feature
-    End Class
-    Partial Public Class TinSurface
-        Inherits Surface
-    End Class
-    Partial Public Class GeneralSurfaceProperties
-    End Class
     Partial Public Class Corridor
         Inherits Feature
     End Class
@@ -79,9 +62,6 @@ Namespace Autodesk.Civil.DatabaseServices
     End Class
 End Namespace
 Namespace Autodesk.Civil.DatabaseServices.Styles
-    Partial Public Class StyleBase
-        Inherits DBObject
-    End Class
     Partial Public Class PipeStyle
         Inherits StyleBase
     End Class
