@@ -20,6 +20,11 @@ Namespace Autodesk.AutoCAD.ApplicationServices
             Database = db : Me.Name = name
             Editor = New Editor(Me)
         End Sub
+        Public ReadOnly Property TransactionManager As TransactionManager
+            Get
+                Return Database.TransactionManager
+            End Get
+        End Property
         Public Function LockDocument() As DocumentLock
             Return New DocumentLock()
         End Function

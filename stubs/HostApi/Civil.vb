@@ -31,6 +31,9 @@ Namespace Autodesk.Civil.ApplicationServices
                 Return New PointGroupCollection(Db)
             End Get
         End Property
+        Public Function GetAllPointIds() As ObjectIdCollection
+            Return New ObjectIdCollection(Db.IdsOf(Of CogoPoint)())
+        End Function
     End Class
 
 End Namespace
@@ -131,12 +134,24 @@ Namespace Autodesk.Civil.DatabaseServices
                 Location = New Point3d(Location.X, Location.Y, value)
             End Set
         End Property
+        ''' <summary>Geographic coordinates need the drawing's coordinate system, which a stand-in drawing never has.</summary>
+        Public ReadOnly Property Latitude As Double
+            Get
+                Throw New InvalidOperationException("The drawing has no coordinate system.")
+            End Get
+        End Property
+        Public ReadOnly Property Longitude As Double
+            Get
+                Throw New InvalidOperationException("The drawing has no coordinate system.")
+            End Get
+        End Property
         Protected Friend Overrides Function ShapePoints() As IEnumerable(Of Point3d)
             Return {Location}
         End Function
     End Class
 
     Public Class PointGroupCollection
+        Implements IEnumerable
         Private ReadOnly db As Database
         Friend Sub New(db As Database)
             Me.db = db
@@ -153,6 +168,9 @@ Namespace Autodesk.Civil.DatabaseServices
         End Property
         Public Function Add(name As String) As ObjectId
             Return db.Add(New PointGroup() With {.Name = name}, ObjectId.Null)
+        End Function
+        Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
+            Return db.IdsOf(Of PointGroup)().GetEnumerator()
         End Function
     End Class
 

@@ -607,6 +607,8 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         End Property
         Public Sub Highlight()
         End Sub
+        Public Sub Highlight(path As FullSubentityPath, highlightAll As Boolean)
+        End Sub
         Public Sub Unhighlight()
         End Sub
         ''' <summary>The points that span the entity; subclasses that have a shape give them.</summary>

@@ -11,6 +11,11 @@ Namespace Autodesk.AutoCAD.Geometry
                 Return New Point2d(0, 0)
             End Get
         End Property
+        Public ReadOnly Property Coordinate(i As Integer) As Double
+            Get
+                Return If(i = 0, X, Y)
+            End Get
+        End Property
         Public Function GetDistanceTo(p As Point2d) As Double
             Return Math.Sqrt((p.X - X) ^ 2 + (p.Y - Y) ^ 2)
         End Function
