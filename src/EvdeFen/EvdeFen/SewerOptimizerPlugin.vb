@@ -16,7 +16,7 @@ Public Class SewerOptimizerPlugin
     Private Shared _settings As New Settings()
     <CommandMethod("SEWER_OPTIMIZER")>
     Public Sub SewerOptimizerCommand()
-        If MyPlugin.IsAuthorized Then
+        If Not MyPlugin.IsAuthorized Then
             System.Windows.MessageBox.Show("Приятно что знаете команды, но активировать прийдётся.", 64)
             Return
         End If
