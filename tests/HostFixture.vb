@@ -36,3 +36,47 @@ Public MustInherit Class HostTest
         Return Db.IdsOf(Of T)().Select(Function(i) CType(i.GetObject(OpenMode.ForRead), T)).ToList()
     End Function
 End Class
+
+''' <summary>Answers the modal dialogs (MsgBox, InputBox) that the code under test shows, in order:
+''' a DialogResult name ("Yes", "No", "OK", "Abort", ...) presses that button; any other text
+''' fills the dialog's text box and presses OK. Their messages are kept in Shown.</summary>
+Public Class DialogAnswers
+    Implements IDisposable
+    Private ReadOnly answers As Queue(Of String)
+    Private ReadOnly timer As New Timer() With {.Interval = 30}
+    Private ReadOnly seen As New HashSet(Of Form)
+    Public ReadOnly Shown As New List(Of String)
+
+    Public Sub New(ParamArray answers As String())
+        Me.answers = New Queue(Of String)(answers)
+        AddHandler timer.Tick, AddressOf Tick
+        timer.Start()
+    End Sub
+
+    Private Shared Function Texts(c As Control) As IEnumerable(Of String)
+        Dim own = If(TypeOf c Is Label, {c.Text}, New String() {})
+        Return own.Concat(c.Controls.Cast(Of Control)().SelectMany(Function(x) Texts(x)))
+    End Function
+
+    Private Sub Tick(sender As Object, e As EventArgs)
+        For Each f In Application.OpenForms.Cast(Of Form)().ToList()
+            If Not f.Modal OrElse seen.Contains(f) Then Continue For
+            seen.Add(f)
+            ' Mono's message box draws its text itself and keeps it in msgbox_text.
+            Dim field = f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+            Shown.Add(If(field IsNot Nothing, CStr(field.GetValue(f)), String.Join(" ", Texts(f))))
+            Dim a = If(answers.Count > 0, answers.Dequeue(), "Cancel")
+            If [Enum].IsDefined(GetType(DialogResult), a) Then
+                f.DialogResult = CType([Enum].Parse(GetType(DialogResult), a), DialogResult)
+            Else
+                Dim box = f.Controls.OfType(Of TextBox)().FirstOrDefault()
+                If box IsNot Nothing Then box.Text = a
+                f.DialogResult = DialogResult.OK
+            End If
+        Next
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        timer.Stop()
+    End Sub
+End Class
