@@ -264,30 +264,47 @@ Namespace Autodesk.Civil.DatabaseServices
                 Return GetField("InnerDiameterOrWidth", 0.0)
             End Get
         End Property
+        ''' <summary>The box of the outer cylinder: along each axis the ends widen by
+        ''' r * sqrt(1 - d²), d the pipe direction's share of that axis.</summary>
         Protected Friend Overrides Function ShapePoints() As IEnumerable(Of Point3d)
-            Return {StartPoint, EndPoint}
+            Dim a = StartPoint, b = EndPoint, r = OuterDiameterOrWidth / 2, v = b - a
+            Dim d = If(v.Length > 0, v / v.Length, New Vector3d(0, 0, 0))
+            Dim w = New Vector3d(r * Math.Sqrt(Math.Max(0, 1 - d.X * d.X)), r * Math.Sqrt(Math.Max(0, 1 - d.Y * d.Y)), r * Math.Sqrt(Math.Max(0, 1 - d.Z * d.Z)))
+            Return {a - w, a + w, b - w, b + w}
         End Function
     End Class
 
-    ''' <summary>A structure (manhole, inlet) of a pipe network, at its Position.</summary>
+    ''' <summary>A structure (manhole, inlet) of a pipe network, its rim at Position.</summary>
     <DxfName("AECC_STRUCTURE")>
     Partial Public Class [Structure]
         Inherits Part
+        ''' <summary>Moving the structure in plan moves the connected pipes' ends with it.</summary>
         Public Property Position As Point3d
             Get
                 Return GetField("Position", Point3d.Origin)
             End Get
             Set(value As Point3d)
+                Dim d As New Vector3d(value.X - Position.X, value.Y - Position.Y, 0)
                 SetField("Position", value)
+                If d.Length = 0 Then Return
+                For Each p In ConnectedPipes()
+                    If p.StartStructureId = ObjectId Then p.StartPoint += d
+                    If p.EndStructureId = ObjectId Then p.EndPoint += d
+                Next
             End Set
         End Property
-        Public ReadOnly Property Location As Point3d
+        Public Property Location As Point3d
             Get
                 Return Position
             End Get
+            Set(value As Point3d)
+                Position = value
+            End Set
         End Property
+        ''' <summary>The body: DiameterOrWidth across, from the bottom (SumpElevation) to the rim.</summary>
         Protected Friend Overrides Function ShapePoints() As IEnumerable(Of Point3d)
-            Return {Position}
+            Dim p = Position, r = DiameterOrWidth / 2
+            Return {New Point3d(p.X - r, p.Y - r, SumpElevation()), New Point3d(p.X + r, p.Y + r, p.Z)}
         End Function
     End Class
 
