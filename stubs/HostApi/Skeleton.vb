@@ -5,6 +5,9 @@ Imports Autodesk.AutoCAD.Geometry
 Namespace Autodesk.Civil
     Public Class PointNotOnEntityException
         Inherits System.Exception
+        Public Sub New(message As String)
+            MyBase.New(message)
+        End Sub
     End Class
 End Namespace
 Namespace Autodesk.Aec.DatabaseServices
