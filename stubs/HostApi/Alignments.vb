@@ -312,14 +312,16 @@ Namespace Autodesk.Civil.DatabaseServices
         End Function
 
         ''' <summary>A profile of the surface along the alignment, in model space: a PVI at every
-        ''' segment end and wherever the alignment crosses a triangle edge, so it is exact between
-        ''' them; stretches off the surface get no PVI.</summary>
+        ''' segment end, every 1/64 of an arc and wherever the alignment crosses a triangle edge
+        ''' (exact along lines); stretches off the surface get no PVI.</summary>
         Public Shared Function CreateFromSurface(profileName As String, alignmentId As ObjectId, surfaceId As ObjectId, layerId As ObjectId, styleId As ObjectId, labelSetId As ObjectId) As ObjectId
             Dim al = CType(alignmentId.GetObject(OpenMode.ForRead), Alignment)
             Dim sf = CType(surfaceId.GetObject(OpenMode.ForRead), Surface)
             Dim pts = sf.Points(), tris = sf.Triangles(), stations As New SortedSet(Of Double)
             For Each g In al.Segs()
-                stations.Add(g.Start) : stations.Add(g.Start + g.Length)
+                For k = 0 To If(g.Bulge = 0, 1, 64)
+                    stations.Add(g.Start + g.Length * k / If(g.Bulge = 0, 1, 64))
+                Next
                 For Each t In tris
                     For k = 0 To 2
                         Dim p = pts(t(k)), q = pts(t((k + 1) Mod 3))
