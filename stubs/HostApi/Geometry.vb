@@ -2,7 +2,8 @@
 Namespace Autodesk.AutoCAD.Geometry
 
     Public Structure Point2d
-        Public ReadOnly X As Double, Y As Double
+        Public ReadOnly Property X As Double
+        Public ReadOnly Property Y As Double
         Public Sub New(x As Double, y As Double)
             Me.X = x : Me.Y = y
         End Sub
@@ -28,7 +29,9 @@ Namespace Autodesk.AutoCAD.Geometry
     End Structure
 
     Public Structure Vector3d
-        Public ReadOnly X As Double, Y As Double, Z As Double
+        Public ReadOnly Property X As Double
+        Public ReadOnly Property Y As Double
+        Public ReadOnly Property Z As Double
         Public Sub New(x As Double, y As Double, z As Double)
             Me.X = x : Me.Y = y : Me.Z = z
         End Sub
@@ -87,7 +90,9 @@ Namespace Autodesk.AutoCAD.Geometry
     End Structure
 
     Public Structure Point3d
-        Public ReadOnly X As Double, Y As Double, Z As Double
+        Public ReadOnly Property X As Double
+        Public ReadOnly Property Y As Double
+        Public ReadOnly Property Z As Double
         Public Sub New(x As Double, y As Double, z As Double)
             Me.X = x : Me.Y = y : Me.Z = z
         End Sub
