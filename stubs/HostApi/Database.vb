@@ -543,7 +543,7 @@ Namespace Autodesk.AutoCAD.DatabaseServices
     End Class
 
     ''' <summary>A block definition; model space is one. Enumerating it gives its entities.</summary>
-    Public Class BlockTableRecord
+    Partial Public Class BlockTableRecord
         Inherits SymbolTableRecord
         Implements IEnumerable
         Public Const ModelSpace As String = "*Model_Space"
@@ -630,12 +630,12 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         End Sub
     End Class
 
-    Public Class Curve
+    Partial Public Class Curve
         Inherits Entity
     End Class
 
     <DxfName("LINE")>
-    Public Class Line
+    Partial Public Class Line
         Inherits Curve
         Public Sub New()
         End Sub
@@ -667,7 +667,7 @@ Namespace Autodesk.AutoCAD.DatabaseServices
     End Class
 
     <DxfName("CIRCLE")>
-    Public Class Circle
+    Partial Public Class Circle
         Inherits Curve
         Public Sub New()
         End Sub

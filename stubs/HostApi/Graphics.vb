@@ -23,6 +23,29 @@ Namespace Autodesk.AutoCAD.Colors
         Public Shared Function FromColorIndex(method As ColorMethod, index As Short) As Color
             Return New Color(method, index)
         End Function
+        ''' <summary>A true colour; its ColorIndex is the nearest colour of the index palette.</summary>
+        Public Shared Function FromRgb(red As Byte, green As Byte, blue As Byte) As Color
+            Dim best As Short = 1, bestD = Double.MaxValue
+            For i As Short = 1 To 255
+                Dim c = IndexRgb(i), d = (c(0) - red) ^ 2 + (c(1) - green) ^ 2 + (c(2) - blue) ^ 2
+                If d < bestD Then best = i : bestD = d
+            Next
+            Return New Color(ColorMethod.ByColor, best)
+        End Function
+        ''' <summary>RGB of an index colour: 1-6 the six full hues, 7 white, 8-9 greys, 10-249 24 hues
+        ''' 15 degrees apart in five shades each at full and half saturation, 250-255 greys.</summary>
+        Private Shared Function IndexRgb(i As Integer) As Double()
+            If i >= 250 OrElse i = 7 Then Dim g = If(i = 7, 255, 51 + (i - 250) * 40.8) : Return {g, g, g}
+            If i = 8 OrElse i = 9 Then Dim g = If(i = 8, 128.0, 192.0) : Return {g, g, g}
+            Dim hue = (i - 1) * 60.0, v = 255.0, s = 1.0
+            If i >= 10 Then
+                Dim k = (i - 10) Mod 10
+                hue = ((i - 10) \ 10) * 15.0 : v = {255.0, 204, 153, 127, 76}(k \ 2) : s = If(k Mod 2 = 0, 1.0, 0.5)
+            End If
+            Dim f = hue / 60, c = v * s, x = c * (1 - Math.Abs(f Mod 2 - 1)), m = v - c
+            Dim rgb = {({c, x, 0.0}), ({x, c, 0.0}), ({0.0, c, x}), ({0.0, x, c}), ({x, 0.0, c}), ({c, 0.0, x})}(CInt(Math.Floor(f)) Mod 6)
+            Return rgb.Select(Function(t) t + m).ToArray()
+        End Function
     End Class
 
 End Namespace
