@@ -170,9 +170,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             Layer = CType(d.Clayer.Open(False), LayerTableRecord).Name
             ColorIndex = 256
         End Sub
-        ''' <summary>Highlighting shows only on screen; the drawing does not change.</summary>
-        Public Overloads Sub Highlight(path As FullSubentityPath, highlightAll As Boolean)
-        End Sub
         Friend Overrides Function Pieces() As List(Of CurvePiece)
             Dim z = GetField("Elevation", 0.0)
             Return Chain(GetList(Of Point2d)("Vertices").Select(Function(p) New Point3d(p.X, p.Y, z)).ToList(), GetList(Of Double)("Bulges"), Closed)
