@@ -103,6 +103,9 @@ Public Class PipeEditTests
             Assert.Equal("The point is outside the surface.", shown(1))
             Assert.Equal("Надо выбрать другую поверхность", shown(2))
             Assert.Equal(New Point3d(200, 10, 97.1), P(3).EndPoint)
+            ' К2-К3's start (on the surface) was moved before its end failed, and stays moved.
+            Assert.Equal(98.72, P(2).StartPoint.Z, 9)
+            Assert.Equal(97.4, P(2).EndPoint.Z)
             Sel(f.grdPipe, 2)
             Assert.Equal("Прервано пользователем", Click(f.pDeth, "2", "Abort").Last())
         End Using
