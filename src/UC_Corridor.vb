@@ -30,7 +30,10 @@ Public Class UC_Corridor
                 station As Double,
                 trans As Transaction) As Double
 
-        Return 10
+        ' The assembly applied nearest the station: its outermost left and right offsets.
+        Dim aa = rgn.AppliedAssemblies.OrderBy(Function(a) Math.Abs(a.Station - station)).First()
+        Dim offs = aa.GetPoints().Select(Function(p) p.StationOffsetElevationToBaseline.Y).ToList()
+        Return offs.Max() - offs.Min()
     End Function
 
     Private Sub tsShag_Leave(sender As Object, e As EventArgs) Handles tsShag.Leave

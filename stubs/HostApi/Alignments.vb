@@ -472,28 +472,32 @@ Namespace Autodesk.Civil.DatabaseServices
         End Sub
     End Class
 
-    ''' <summary>A corridor. Baselines field: per baseline the list of its regions, each [StartStation; EndStation].</summary>
+    ''' <summary>A corridor. Baselines field: per baseline the list of its regions, each
+    ''' [StartStation; EndStation; AppliedAssemblies], AppliedAssemblies a list of
+    ''' [Station; [Q(offset, elevation); ...]]: the assembly's calculated points at that station,
+    ''' offsets from the baseline positive to the right.</summary>
     <DxfName("AECC_CORRIDOR")>
     Partial Public Class Corridor
         Public ReadOnly Property Baselines As List(Of Baseline)
             Get
                 Return GetList(Of Object)("Baselines").Select(Function(b) New Baseline With {
-                    .Regions = CType(b, IEnumerable).Cast(Of Object)().Select(Function(r) CType(r, IEnumerable).Cast(Of Object)().Select(Function(x) Convert.ToDouble(x)).ToArray()).ToList()}).ToList()
+                    .Regions = CType(b, IEnumerable).Cast(Of Object)().Select(Function(r) CType(r, IEnumerable).Cast(Of Object)().ToArray()).ToList()}).ToList()
             End Get
         End Property
     End Class
 
     Partial Public Class Baseline
-        Friend Regions As List(Of Double())
+        Friend Regions As List(Of Object())
         Public ReadOnly Property BaselineRegions As List(Of BaselineRegion)
             Get
-                Return Regions.Select(Function(r) New BaselineRegion With {.S = r(0), .E = r(1)}).ToList()
+                Return Regions.Select(Function(r) New BaselineRegion With {.S = Convert.ToDouble(r(0)), .E = Convert.ToDouble(r(1)),
+                    .Applied = If(r.Length > 2, CType(r(2), IEnumerable).Cast(Of Object)(), Enumerable.Empty(Of Object)())}).ToList()
             End Get
         End Property
     End Class
 
     Partial Public Class BaselineRegion
-        Friend S, E As Double
+        Friend S, E As Double, Applied As IEnumerable(Of Object)
         Public ReadOnly Property StartStation As Double
             Get
                 Return S
@@ -504,6 +508,31 @@ Namespace Autodesk.Civil.DatabaseServices
                 Return E
             End Get
         End Property
+        ''' <summary>The assemblies applied along the region, in stored order.</summary>
+        Public ReadOnly Property AppliedAssemblies As List(Of AppliedAssembly)
+            Get
+                Return Applied.Select(Function(a) CType(a, IEnumerable).Cast(Of Object)().ToArray()).Select(Function(a) New AppliedAssembly With {
+                    .St = Convert.ToDouble(a(0)), .Pts = CType(a(1), IEnumerable).Cast(Of Point2d)().ToList()}).ToList()
+            End Get
+        End Property
+    End Class
+
+    ''' <summary>An assembly applied at a station of a baseline region, with its calculated points.</summary>
+    Public Class AppliedAssembly
+        Friend St As Double, Pts As List(Of Point2d)
+        Public ReadOnly Property Station As Double
+            Get
+                Return St
+            End Get
+        End Property
+        Public Function GetPoints() As List(Of CalculatedPoint)
+            Return Pts.Select(Function(q) New CalculatedPoint With {.StationOffsetElevationToBaseline = New Point3d(St, q.X, q.Y)}).ToList()
+        End Function
+    End Class
+
+    ''' <summary>A point of an applied assembly: X its station, Y its offset, Z its elevation.</summary>
+    Public Class CalculatedPoint
+        Public Property StationOffsetElevationToBaseline As Point3d
     End Class
 
 End Namespace
