@@ -233,6 +233,9 @@ Partial Public Class F_Pipe
                     Dim K As [Structure] = DirectCast(trans.GetObject(CObj(grdStruct(colSIDS.Index, grdStruct.Rows(i).Index).Value), OpenMode.ForRead, False, True), [Structure])
                     ' Structures with the style "Угол" are left out of the export.
                     If K.StyleName <> "Угол" Then
+                        ' A structure with no connected pipes throws here, before any of its
+                        ' fields are added. The error is shown and that structure is skipped.
+                        dia = CInt(PipeDiametr(K.ConnectedPipe(0)))
                         'Name Desc
                         If St <> "" Then St = St & vbCrLf
                         St = St & K.Description & ";"
@@ -242,9 +245,6 @@ Partial Public Class F_Pipe
                         ' pipe. With three pipes the fields are d0, d1, "", "" and then d2. With
                         ' one pipe all four are empty and d0 follows.
                         For i2 As Integer = 0 To 3 Step 1
-                            ' A structure with no connected pipes throws here. The error is shown
-                            ' and that structure is skipped.
-                            dia = CInt(PipeDiametr(K.ConnectedPipe(0)))
                             If i2 < K.ConnectedPipesCount - 1 Then
                                 St = St & PipeDiametr(K.ConnectedPipe(i2)) & ";" 'dia
                                 dia = CInt(PipeDiametr(K.ConnectedPipe(i2 + 1)))
