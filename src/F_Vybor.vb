@@ -216,7 +216,7 @@ Public Class F_Vybor
                     grdData.Rows(i).Cells(20).Value = numbers(0)
                 End If
 
-            Catch ex As Exception
+            Catch ex As System.Exception
                 grdData.Rows(i).Cells(20).Value = "0"
             End Try
             If Len(grdData.Rows(i).Cells(20).Value) > maxlen Then maxlen = Len(grdData.Rows(i).Cells(20).Value)
