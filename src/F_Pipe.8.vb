@@ -188,9 +188,7 @@ Partial Public Class F_Pipe
                     X += 1
                 End If
             Next
-            ' VB bounds are inclusive, so this array has X + 1 slots and only the first X are
-            ' filled.
-            Dim objid0(X) As ObjectId
+            Dim objid0(X - 1) As ObjectId
 
             Dim n As Integer = 0
             For k As Integer = 0 To grdLabel.Rows.Count - 1 Step 1

@@ -89,21 +89,22 @@ Partial Public Class F_Pipe
                             iname = ""
                             Dim mydepth As Decimal
                             ' Every listed structure is checked, not just those on this route. The
-                            ' start row takes the description of the last structure whose plan
-                            ' position equals the start point, or stays empty if none does.
+                            ' start row takes the description and depth of the last structure whose
+                            ' plan position equals the start point; with none, the name stays empty
+                            ' and the depth 0.
                             For Each myStructRow As DataGridViewRow In Me.grdStruct.Rows
                                 Dim myPoint As [Structure] = tr.GetObject(grdStruct.Item(Me.colSIDS.Index, myStructRow.Index).Value, OpenMode.ForRead, False, True)
                                 Dim point2 As Point2d
                                 point2 = New Point2d(myPoint.Location.X, myPoint.Location.Y)
-                                Try
-                                    ' Two decimals with digit grouping off, so the text converts
-                                    ' back to Decimal. Structures with no connected pipe depth
-                                    ' fall back to 0.
-                                    mydepth = FormatNumber(myPoint.PipeLowestBottomDepth, 2, , , TriState.False)
-                                Catch ex As Exception
-                                    mydepth = 0
-                                End Try
                                 If point1.Equals(point2) Then
+                                    Try
+                                        ' Two decimals with digit grouping off, so the text converts
+                                        ' back to Decimal. Structures with no connected pipe depth
+                                        ' fall back to 0.
+                                        mydepth = FormatNumber(myPoint.PipeLowestBottomDepth, 2, , , TriState.False)
+                                    Catch ex As Exception
+                                        mydepth = 0
+                                    End Try
                                     iname = myPoint.Description
                                 End If
                             Next
@@ -255,7 +256,7 @@ Partial Public Class F_Pipe
             Dim numbers As String() = matches.ToArray
             Try
                 grdAlign.Item(colNAS.Index, i).Value = numbers(0)
-            Catch ex As Exception
+            Catch ex As System.Exception
                 grdAlign.Item(colNAS.Index, i).Value = "0"
             End Try
             If Len(grdAlign.Item(colNAS.Index, i).Value) > MAX Then
