@@ -664,7 +664,6 @@ Partial Class F_Align
         '
         DataGridViewCellStyle18.BackColor = System.Drawing.Color.Silver
         Me.grdVar.AlternatingRowsDefaultCellStyle = DataGridViewCellStyle18
-        Me.grdVar.AutoSizeColumnsMode = System.Windows.Forms.DataGridViewAutoSizeColumnsMode.AllCells
         DataGridViewCellStyle19.Alignment = System.Windows.Forms.DataGridViewContentAlignment.MiddleCenter
         DataGridViewCellStyle19.BackColor = System.Drawing.SystemColors.Control
         DataGridViewCellStyle19.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(204, Byte))
@@ -675,6 +674,7 @@ Partial Class F_Align
         Me.grdVar.ColumnHeadersDefaultCellStyle = DataGridViewCellStyle19
         Me.grdVar.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize
         Me.grdVar.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.Column1, Me.Column5, Me.Column6, Me.Column11, Me.Column10, Me.Column12, Me.Column13})
+        Me.grdVar.AutoSizeColumnsMode = System.Windows.Forms.DataGridViewAutoSizeColumnsMode.AllCells
         Me.grdVar.Dock = System.Windows.Forms.DockStyle.Fill
         Me.grdVar.Location = New System.Drawing.Point(3, 3)
         Me.grdVar.Name = "grdVar"

@@ -5,11 +5,12 @@ Imports Autodesk.AutoCAD.Geometry
 
 Namespace Autodesk.Civil
 
-    ''' <summary>Thrown when a point lies off the surface.</summary>
+    ''' <summary>Thrown when a point lies off the surface; a host runtime exception, as callers
+    ''' catch it either by this name or as Autodesk.AutoCAD.Runtime.Exception.</summary>
     Public Class SurfaceException
-        Inherits System.Exception
+        Inherits Global.Autodesk.AutoCAD.Runtime.Exception
         Public Sub New(message As String)
-            MyBase.New(message)
+            MyBase.New(Global.Autodesk.AutoCAD.Runtime.ErrorStatus.OutOfRange, message)
         End Sub
     End Class
 
