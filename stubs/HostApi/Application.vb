@@ -90,9 +90,6 @@ Namespace Autodesk.AutoCAD.ApplicationServices.Core
         Public Shared Function GetSystemVariable(name As String) As Object
             Return SysVars(name)
         End Function
-        Public Shared Sub SetSystemVariable(name As String, value As Object)
-            SysVars(name) = value
-        End Sub
     End Class
 
 End Namespace

@@ -205,11 +205,6 @@ Namespace Autodesk.Civil.DatabaseServices
             Next
             Return Db.IdsOf(Of CogoPoint)().Select(Function(i) CType(i.Open(False), CogoPoint).PointNumber).Where(Function(n) wanted.Contains(n)).OrderBy(Function(n) n).ToArray()
         End Function
-        Public ReadOnly Property PointsCount As Integer
-            Get
-                Return GetPointNumbers().Length
-            End Get
-        End Property
     End Class
 
     ''' <summary>A civil object: its name, description and style.</summary>

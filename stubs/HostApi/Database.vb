@@ -161,11 +161,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
                 Return Db
             End Get
         End Property
-        Public ReadOnly Property IsNewObject As Boolean
-            Get
-                Return Db Is Nothing
-            End Get
-        End Property
         Public Property OwnerId As ObjectId
             Get
                 Return GetField("$owner", ObjectId.Null)
@@ -177,11 +172,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         Public ReadOnly Property IsErased As Boolean
             Get
                 Return GetField("$erased", False)
-            End Get
-        End Property
-        Public ReadOnly Property IsWriteEnabled As Boolean
-            Get
-                Return True
             End Get
         End Property
         Public Sub [Erase]()
@@ -220,9 +210,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
     End Class
 
     Public Class RXObject
-        Public Shared Function GetClass(t As Type) As RXClass
-            Return New RXClass(t)
-        End Function
     End Class
 
     Public Structure Extents3d
@@ -388,14 +375,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             Open.Add(t)
             Return t
         End Function
-        Public Function StartOpenCloseTransaction() As Transaction
-            Return StartTransaction()
-        End Function
-        Public ReadOnly Property TopTransaction As Transaction
-            Get
-                Return Open.LastOrDefault()
-            End Get
-        End Property
         Public Function GetObject(id As ObjectId, mode As OpenMode) As DBObject
             Return id.Open(False)
         End Function
@@ -524,22 +503,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
 
     Public Class LayerTableRecord
         Inherits SymbolTableRecord
-        Public Property IsOff As Boolean
-            Get
-                Return GetField("IsOff", False)
-            End Get
-            Set(value As Boolean)
-                SetField("IsOff", value)
-            End Set
-        End Property
-        Public Property IsFrozen As Boolean
-            Get
-                Return GetField("IsFrozen", False)
-            End Get
-            Set(value As Boolean)
-                SetField("IsFrozen", value)
-            End Set
-        End Property
     End Class
 
     ''' <summary>A block definition; model space is one. Enumerating it gives its entities.</summary>
@@ -600,16 +563,9 @@ Namespace Autodesk.AutoCAD.DatabaseServices
                 SetField("Visible", value)
             End Set
         End Property
-        Public ReadOnly Property BlockId As ObjectId
-            Get
-                Return OwnerId
-            End Get
-        End Property
         Public Sub Highlight()
         End Sub
         Public Sub Highlight(path As FullSubentityPath, highlightAll As Boolean)
-        End Sub
-        Public Sub Unhighlight()
         End Sub
         ''' <summary>The points that span the entity; subclasses that have a shape give them.</summary>
         Protected Friend Overridable Function ShapePoints() As IEnumerable(Of Point3d)

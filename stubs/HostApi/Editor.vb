@@ -256,7 +256,6 @@ Namespace Autodesk.AutoCAD.EditorInput
     Public Class PromptSelectionOptions
         Public Property MessageForAdding As String = vbLf & "Select objects: "
         Public Property SingleOnly As Boolean
-        Public Property AllowDuplicates As Boolean
     End Class
 
     Public Class Editor
@@ -427,11 +426,6 @@ Namespace Autodesk.AutoCAD.EditorInput
             Dim ids = ms.EntityIds().Where(Function(i) filter Is Nothing OrElse filter.Matches(CType(i.Open(False), Entity))).ToList()
             If ids.Count = 0 Then Return New PromptSelectionResult(PromptStatus.Error)
             Return New PromptSelectionResult(PromptStatus.OK) With {.Value = New SelectionSet(ids)}
-        End Function
-
-        Public Function SelectImplied() As PromptSelectionResult
-            If ImpliedSelection.Count = 0 Then Return New PromptSelectionResult(PromptStatus.Error)
-            Return New PromptSelectionResult(PromptStatus.OK) With {.Value = New SelectionSet(ImpliedSelection.ToList())}
         End Function
 
         Public Sub SetImpliedSelection(ids As ObjectId())

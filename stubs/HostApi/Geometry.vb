@@ -117,9 +117,6 @@ Namespace Autodesk.AutoCAD.Geometry
         Public Function DistanceTo(p As Point3d) As Double
             Return (p - Me).Length
         End Function
-        Public Function GetVectorTo(p As Point3d) As Vector3d
-            Return p - Me
-        End Function
         Public Function GetAsVector() As Vector3d
             Return New Vector3d(X, Y, Z)
         End Function
@@ -131,9 +128,6 @@ Namespace Autodesk.AutoCAD.Geometry
         End Function
         Public Function TransformBy(m As Matrix3d) As Point3d
             Return m.Apply(X, Y, Z, 1)
-        End Function
-        Public Function IsEqualTo(p As Point3d) As Boolean
-            Return DistanceTo(p) < 0.0000000001
         End Function
         Public Shared Operator +(p As Point3d, v As Vector3d) As Point3d
             Return New Point3d(p.X + v.X, p.Y + v.Y, p.Z + v.Z)
@@ -259,10 +253,6 @@ Namespace Autodesk.AutoCAD.Geometry
         Public Sub New(pts As Point3d())
             MyBase.New(pts)
         End Sub
-    End Class
-
-    Public Class Point2dCollection
-        Inherits List(Of Point2d)
     End Class
 
 End Namespace

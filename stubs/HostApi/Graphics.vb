@@ -75,8 +75,6 @@ Namespace Autodesk.AutoCAD.GraphicsInterface
         Public Function EraseTransient(d As Drawable, viewportNumbers As IntegerCollection) As Boolean
             Return Transients.Remove(d)
         End Function
-        Public Sub UpdateTransient(d As Drawable, viewportNumbers As IntegerCollection)
-        End Sub
     End Class
 
 End Namespace
@@ -92,14 +90,6 @@ Namespace Autodesk.AutoCAD.Windows
             form.Controls.Add(tabs)
             form.Size = New Drawing.Size(420, 600)
         End Sub
-        Public Property Name As String
-            Get
-                Return form.Text
-            End Get
-            Set(value As String)
-                form.Text = value
-            End Set
-        End Property
         Public Sub Add(name As String, control As Control)
             Dim page As New TabPage(name)
             control.Dock = DockStyle.Fill
@@ -121,15 +111,6 @@ Namespace Autodesk.AutoCAD.Windows
             Set(value As Drawing.Size)
                 form.Size = value
             End Set
-        End Property
-        Public Property Style As Integer
-        Public Property Dock As Integer
-        Public Property KeepFocus As Boolean
-        Public Property DockEnabled As Integer
-        Public ReadOnly Property Count As Integer
-            Get
-                Return tabs.TabPages.Count
-            End Get
         End Property
     End Class
 
