@@ -444,8 +444,8 @@ Partial Public Class F_Pipe
             s1 = Replace(txtMPoint2.Text, "\d", txtPointNumb.Text)
         End If
         If rbtnPoint3.Checked = True Then
-            ' The third point mask takes the counter at "\@", not at "\d".
-            s1 = Replace(txtMPoint3.Text, "\@", txtPointNumb.Text)
+            ' The third point mask takes the letter at "\@".
+            s1 = Replace(txtMPoint3.Text, "\@", txtPointChr.Text)
         End If
         AutoName(s1, chkPoint.Checked, txtPointNumb)
         Try

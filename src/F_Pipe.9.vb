@@ -154,7 +154,7 @@ Partial Public Class F_Pipe
                     End If
                 Next
             End If
-        Catch ex As Exception
+        Catch ex As System.Exception
             MsgBox(ex.Message)
             ' On failure all three counters return to their values from the start of this call,
             ' undoing any partial increments.
@@ -291,6 +291,8 @@ Partial Public Class F_Pipe
         saveFileDialog.Filter = "Для землянки|*.csv"
         ' Показать диалоговое окно выбора файла
         If saveFileDialog.ShowDialog(Me) = DialogResult.OK Then
+            ' A box ticked last is still in edit mode, as the toolbar button takes no focus.
+            Me.grdAlign.EndEdit()
             For i As Integer = 0 To Me.grdAlign.Rows.Count - 1 Step 1
                 'если трасса выбрана для печати
                 If Me.grdAlign.Rows(i).Cells(0).Value = True Then

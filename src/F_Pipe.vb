@@ -79,8 +79,7 @@ Partial Public Class F_Pipe
     Private pStyleCol(), sStyleCol() As ObjectId
     Private X As Integer
     ''' <summary>
-    ''' Color is a structure, so this field is never Nothing. It holds Color.Empty until assigned,
-    ''' and IsEmpty reports True in that state.
+    ''' The fore colour of pipe rows whose depth could not be set.
     ''' </summary>
-    Private ErrColor As Drawing.Color
+    Private ErrColor As Drawing.Color = Drawing.Color.Red
 End Class

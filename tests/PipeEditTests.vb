@@ -98,11 +98,17 @@ Public Class PipeEditTests
         Using f = OpenForm()
             ' Both pipes end off the surface: the first failure asks, the second is only coloured.
             Sel(f.grdPipe, 1, 2)
+            ' Mono's rows share their template's style, .NET's have one each.
+            For Each r As DataGridViewRow In f.grdPipe.Rows
+                r.DefaultCellStyle = New DataGridViewCellStyle(r.DefaultCellStyle)
+            Next
             Dim shown = Click(f.pDeth, "2", "Retry")
             Assert.Equal(3, shown.Count)
             Assert.Equal("The point is outside the surface.", shown(1))
             Assert.Equal("Надо выбрать другую поверхность", shown(2))
             Assert.Equal(New Point3d(200, 10, 97.1), P(3).EndPoint)
+            ' Only the second failure is coloured.
+            Assert.Single(f.grdPipe.Rows.Cast(Of DataGridViewRow)().Where(Function(r) Not r.DefaultCellStyle.ForeColor.IsEmpty))
             ' К2-К3's start (on the surface) was moved before its end failed, and stays moved.
             Assert.Equal(98.72, P(2).StartPoint.Z, 9)
             Assert.Equal(97.4, P(2).EndPoint.Z)

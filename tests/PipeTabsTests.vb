@@ -130,10 +130,11 @@ Public Class PipeTabsTests
         Assert.Equal("Уг.-3\P45%%d", Descr(&H31))
         Assert.Equal("4", f.txtUgolNumb.Text)
 
-        ' The point template 3 takes the counter at \@; the letter advances (in the host's
+        ' The point template 3 takes the letter at \@; the letter advances (in the host's
         ' Russian code page, as Asc and Chr use it).
         f.rbtnPoint3.Checked = True
         f.txtPointNumb.Text = "5"
+        f.txtPointChr.Text = "К"
         HostSession.Feed("61")
         Dim culture = Threading.Thread.CurrentThread.CurrentCulture
         Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("ru-RU")
@@ -142,9 +143,9 @@ Public Class PipeTabsTests
         Finally
             Threading.Thread.CurrentThread.CurrentCulture = culture
         End Try
-        Assert.Equal("Т.-5", Descr(&H31))
+        Assert.Equal("Т.-К", Descr(&H31))
         Assert.Equal("6", f.txtPointNumb.Text)
-        Assert.Equal("Б", f.txtPointChr.Text)
+        Assert.Equal("Л", f.txtPointChr.Text)
 
         ' The counts are taken again from the grid when the tab opens.
         f.grdStruct(f.colSPrim.Index, 1).Value = "ВК-9"
@@ -219,6 +220,14 @@ Public Class PipeTabsTests
         f.cmbAligment.SelectedIndex = f.cmbAligment.FindStringExact("К10")
         Assert.Equal({"ВК-3|ВК-5|0", "ВК-4|ВК-6|50"}, Rows(f.grdImya, f.colNImya, f.colNewName, f.colNPK))
         Assert.Equal("7", f.txtNKol.Text)
+
+        ' No structure on "Сброс": the message shows, the grid stays empty, the counters are kept.
+        Using d As New DialogAnswers("OK")
+            f.cmbAligment.SelectedIndex = f.cmbAligment.FindStringExact("Сброс")
+            Assert.Single(d.Shown)
+        End Using
+        Assert.Equal(0, f.grdImya.Rows.Count)
+        Assert.Equal({"7", "1", "1"}, {f.txtNKol.Text, f.txtNUgol.Text, f.txtNPerehod.Text})
         f.Close()
     End Sub
 
@@ -240,8 +249,14 @@ Public Class PipeTabsTests
 
         f.grdAlign(0, 1).Value = True
         f.grdAlign(0, 2).Value = True
+        ' "Сброс" (no structures) ticked last, as by the mouse: its box is still being edited.
+        f.grdAlign.CurrentCell = f.grdAlign(0, 3)
+        f.grdAlign.BeginEdit(False)
+        CType(f.grdAlign(0, 3), DataGridViewCheckBoxCell).EditingCellFormattedValue = True
+        f.grdAlign.NotifyCurrentCellDirty(True)
         Dim path = IO.Path.Combine(IO.Path.GetTempPath(), "pipetabs-" & Guid.NewGuid().ToString("N") & ".csv")
         Dim t As New Timer() With {.Interval = 50}
+        Dim d As DialogAnswers = Nothing
         AddHandler t.Tick,
             Sub()
                 ' Mono's save dialog: type the name into its file name box and press Save.
@@ -250,13 +265,18 @@ Public Class PipeTabsTests
                 t.Stop()
                 dlg.Controls.OfType(Of ComboBox)().First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = path
                 CType(dlg.AcceptButton, Button).PerformClick()
+                d = New DialogAnswers("OK")
             End Sub
         t.Start()
         f.ToolStripButton4.PerformClick()
         t.Dispose()
+        d.Dispose()
+        ' "Сброс" has no structures: its naming fails with a message, its section stays empty.
+        Assert.Single(d.Shown)
         Assert.Equal("Участок К2" & vbCrLf & "ВК-10;0;;1.61;1.61" & vbCrLf & "ВК-1;10;1;2.11;2.11" & vbCrLf & "т.-1;50;0;;" & vbCrLf &
                      "Уг.-1;100;0;2.61;2.61" & vbCrLf & "ВК-2;160;1;3.11;3.11" & vbCrLf & "Итого по участку" & vbCrLf & vbCrLf &
-                     "Участок К10" & vbCrLf & "ВК-3;0;1;2.11;2.11" & vbCrLf & "ВК-4;50;1;2.31;2.31" & vbCrLf & "Итого по участку" & vbCrLf,
+                     "Участок К10" & vbCrLf & "ВК-3;0;1;2.11;2.11" & vbCrLf & "ВК-4;50;1;2.31;2.31" & vbCrLf & "Итого по участку" & vbCrLf & vbCrLf &
+                     "Участок Сброс" & vbCrLf & "Итого по участку" & vbCrLf,
                      IO.File.ReadAllText(path))
         IO.File.Delete(path)
         f.Close()
