@@ -727,7 +727,7 @@ Public Class F_Align
                             grdShurf.Item(colShNameAlign.Index, grdShurf.Rows.Count - 1).Value = acAlign.Name
                             grdShurf.Item(colShAX.Index, grdShurf.Rows.Count - 1).Value = FormatNumber(acEN.Coordinate(0), form, , , 0)
                             grdShurf.Item(colShAY.Index, grdShurf.Rows.Count - 1).Value = FormatNumber(acEN.Coordinate(1), form, , , 0)
-                            grdShurf.Item(colShPK.Index, grdShurf.Rows.Count - 1).Value = acAlign1.StartStation
+                            grdShurf.Item(colShPK.Index, grdShurf.Rows.Count - 1).Value = acAlign1.EndStation
 
 
                             Dim ZZ As Func(Of Point2d, Point2d, Double) = Function(p1, p2) Math.Sqrt((p1.X - p2.X) ^ 2 + (p1.Y - p2.Y) ^ 2)

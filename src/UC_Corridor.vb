@@ -30,9 +30,10 @@ Public Class UC_Corridor
                 station As Double,
                 trans As Transaction) As Double
 
-        ' The assembly applied nearest the station: its outermost left and right offsets.
-        Dim aa = rgn.AppliedAssemblies.OrderBy(Function(a) Math.Abs(a.Station - station)).First()
-        Dim offs = aa.GetPoints().Select(Function(p) p.StationOffsetElevationToBaseline.Y).ToList()
+        ' The assembly applied nearest the station (its points' station along the baseline): its
+        ' outermost left and right offsets.
+        Dim aa = rgn.AppliedAssemblies.OrderBy(Function(a) Math.Abs(a.Points.First().StationOffsetElevationToBaseline.X - station)).First()
+        Dim offs = aa.Points.Select(Function(p) p.StationOffsetElevationToBaseline.Y).ToList()
         Return offs.Max() - offs.Min()
     End Function
 

@@ -15,18 +15,17 @@ Imports Autodesk.Civil.DatabaseServices.Styles
 Public Class ucPipeNetworkItem
     Private _networkId As ObjectId
     ''' <summary>
-    ''' True only while LoadNetworkInfo runs. The family SelectedIndexChanged handlers return at
-    ''' once while it is set, so selecting index 0 during a reload neither loads sizes nor stores a
-    ''' family id.
+    ''' True while LoadNetworkInfo fills the family lists. The family SelectedIndexChanged handlers
+    ''' return at once while it is set.
     ''' </summary>
     Private _isLoading As Boolean = False
     ''' <summary>
-    ''' Stays Null until the user picks a structure family. GetOrCreateStructure throws while it is
+    ''' Stays Null until a structure family is chosen. GetOrCreateStructure throws while it is
     ''' Null.
     ''' </summary>
     Private _StructFamilyId As ObjectId
     ''' <summary>
-    ''' Stays Null until the user picks a pipe family. btnAddPipe_Click refuses to run while it is
+    ''' Stays Null until a pipe family is chosen. btnAddPipe_Click refuses to run while it is
     ''' Null.
     ''' </summary>
     Private _pipeFamilyId As ObjectId = ObjectId.Null
@@ -94,8 +93,9 @@ Public Class ucPipeNetworkItem
 
             End Using
 
-            ' Defaults are selected after the transaction closes, with _isLoading still True, so
-            ' the size lists are not filled here.
+            ' Defaults are selected after the transaction closes, with _isLoading cleared, so the
+            ' family handlers fill the size lists and keep the family ids.
+            _isLoading = False
             If cboPipeFamily.Items.Count > 0 Then cboPipeFamily.SelectedIndex = 0
             If cboStructFamily.Items.Count > 0 Then cboStructFamily.SelectedIndex = 0
 

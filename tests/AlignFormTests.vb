@@ -268,10 +268,10 @@ Public Class AlignFormTests
         f.txtShurfFiltr.Text = "T"
         f.tsAnaliz.PerformClick()
         Assert.Equal(4, f.TabControl1.SelectedIndex)
-        Dim rows = f.grdShurf.Rows.Cast(Of DataGridViewRow)().Select(Function(r) String.Join(" ", r.Cells.Cast(Of DataGridViewCell)().Take(5).Select(Function(c) c.Value))).ToList()
-        ' The start of each first segment, then each segment's end; A3 is filtered out.
-        Assert.Equal({"T1 0.00 0.00 Ш-1 0.00", "T1 100.00 0.00 Ш-2 79.40", "T1 100.00 50.00 Ш-2 60.03", "T1 160.00 50.00 Ш-2 2.00", "T1 200.00 50.00 Ш-2 40.05",
-                      "T12 0.00 100.00 Ш-1 100.00", "T12 30.00 140.00 Ш-1 61.01", "T12 30.00 200.00 Ш-1 1.41"}, rows.OrderBy(Function(s) s))
+        Dim rows = f.grdShurf.Rows.Cast(Of DataGridViewRow)().Select(Function(r) String.Join(" ", r.Cells.Cast(Of DataGridViewCell)().Select(Function(c) c.Value))).ToList()
+        ' The start of each first segment, then each segment's end at its station; A3 is filtered out.
+        Assert.Equal({"T1 0.00 0.00 Ш-1 0.00 0", "T1 100.00 0.00 Ш-2 79.40 100", "T1 100.00 50.00 Ш-2 60.03 150", "T1 160.00 50.00 Ш-2 2.00 210", "T1 200.00 50.00 Ш-2 40.05 250",
+                      "T12 0.00 100.00 Ш-1 100.00 1000", "T12 30.00 140.00 Ш-1 61.01 1050", "T12 30.00 200.00 Ш-1 1.41 1110"}, rows.OrderBy(Function(s) s))
         Assert.Equal({"Ш-1", "Ш-1", "Ш-1", "Ш-1", "Ш-2", "Ш-2", "Ш-2", "Ш-2"}, Column(f.grdShurf, f.colShurfName.Index))
         Assert.Equal(" 8", f.grdShurf.Rows(7).HeaderCell.Value)
         f.Close()

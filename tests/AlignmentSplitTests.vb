@@ -73,7 +73,8 @@ Public Class AlignmentSplitTests
     Public Sub SplitAlignStepMarksAndCutsAtEachStepStation()
         CData.CData.MyPlugin.IsAuthorized = True
         Try
-            Run("SPLITALIGN_STEP", "30", "", "Да", "2")
+            ' Enter takes the default step 160 and marks the nodes (Да).
+            Run("SPLITALIGN_STEP", "30", "", "", "2")
         Finally
             CData.CData.MyPlugin.IsAuthorized = False
         End Try

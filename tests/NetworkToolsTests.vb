@@ -137,7 +137,7 @@ Public Class NetworkToolsTests
             Assert.Equal({"Road 0 7", "Road 50 8.5", "Road 100 12", "Road 100 12", "Road 150 8", "Ramp 10 6.5", "Ramp 60 8"}, rows)
             Assert.False(CType(Member(uc, "tsProgr"), ToolStripProgressBar).Visible)
         Finally
-            palette.Close()
+            palette.Dispose()
         End Try
     End Sub
 
@@ -150,6 +150,23 @@ Public Class NetworkToolsTests
                 uc.GetType().GetMethod("tsShag_Leave", Flags).Invoke(uc, {tsShag, EventArgs.Empty})
                 Assert.Equal(t.Split("="c)(1), tsShag.Text)
             Next
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ChoosingTheDefaultFamiliesListsTheirSizes()
+        ' What AddPipe's LoadNetworkInfo (it names WPF) does once the family lists are filled.
+        Dim db = OpenData()
+        Dim fam = Function(h As Long) db.GetObjectId(False, New Handle(h), 0)
+        Using item As New CData.ucPipeNetworkItem()
+            Dim combo = Function(n As String) CType(Member(item, n), ComboBox)
+            combo("cboPipeFamily").Items.Add(New CData.ComboItem("PVC Pipe", fam(&H51)))
+            combo("cboStructFamily").Items.Add(New CData.ComboItem("Manhole", fam(&H53)))
+            combo("cboPipeFamily").SelectedIndex = 0
+            combo("cboStructFamily").SelectedIndex = 0
+            Assert.Equal("PVC 200", combo("cboPipePart").Text)
+            Assert.Equal("MH 1000", combo("cboStructPart").Text)
+            Assert.Equal({fam(&H51), fam(&H53)}, {Member(item, "_pipeFamilyId"), Member(item, "_StructFamilyId")})
         End Using
     End Sub
 

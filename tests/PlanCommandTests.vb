@@ -199,7 +199,9 @@ Public Class PlanCommandTests
     Public Sub LevelBlockShowsTheSamePaletteAgainAndAsksForBothChoices()
         Run("LevelBlock")
         Dim f = Palette()
-        f.Visible = False
+        ' Its close box only hides it, as the host's does.
+        f.Close()
+        Assert.False(f.Visible)
         Run("LevelBlock")
         Assert.True(f.Visible)
         Assert.Same(f, Palette())

@@ -83,6 +83,7 @@ Namespace CData
                 ' Спросить, размечать ли узлы
                 Dim markOpt As New PromptKeywordOptions(vbLf & "Отметить узлы? [Да/Нет] ", "Да Нет")
                 markOpt.AllowNone = True
+                markOpt.Keywords.Default = "Да"
                 Dim markRes = ed.GetKeywords(markOpt)
                 If markRes.Status <> PromptStatus.OK Then Return
                 ' An empty keyword result is treated the same as Да.

@@ -520,14 +520,11 @@ Namespace Autodesk.Civil.DatabaseServices
     ''' <summary>An assembly applied at a station of a baseline region, with its calculated points.</summary>
     Public Class AppliedAssembly
         Friend St As Double, Pts As List(Of Point2d)
-        Public ReadOnly Property Station As Double
+        Public ReadOnly Property Points As List(Of CalculatedPoint)
             Get
-                Return St
+                Return Pts.Select(Function(q) New CalculatedPoint With {.StationOffsetElevationToBaseline = New Point3d(St, q.X, q.Y)}).ToList()
             End Get
         End Property
-        Public Function GetPoints() As List(Of CalculatedPoint)
-            Return Pts.Select(Function(q) New CalculatedPoint With {.StationOffsetElevationToBaseline = New Point3d(St, q.X, q.Y)}).ToList()
-        End Function
     End Class
 
     ''' <summary>A point of an applied assembly: X its station, Y its offset, Z its elevation.</summary>

@@ -89,6 +89,12 @@ Namespace Autodesk.AutoCAD.Windows
             form.Text = name
             form.Controls.Add(tabs)
             form.Size = New Drawing.Size(420, 600)
+            ' As the host's palette, the close box only hides it.
+            AddHandler form.FormClosing, Sub(s, e)
+                                             If e.CloseReason <> CloseReason.UserClosing Then Return
+                                             e.Cancel = True
+                                             form.Hide()
+                                         End Sub
         End Sub
         Public Sub Add(name As String, control As Control)
             Dim page As New TabPage(name)
