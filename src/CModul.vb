@@ -48,9 +48,8 @@ Module CModul
 
         ' Writing to the drawing from outside a command, such as from a WPF window, needs the
         ' document locked.
-        ACAP.DocumentManager.MdiActiveDocument.LockDocument()
-
-        Using trans As Transaction = acCurDb.TransactionManager.StartTransaction
+        Using docLock = ACAP.DocumentManager.MdiActiveDocument.LockDocument(),
+              trans As Transaction = acCurDb.TransactionManager.StartTransaction
 
             Dim blkTbl As BlockTable
             blkTbl = trans.GetObject(acCurDb.BlockTableId,
@@ -85,9 +84,8 @@ Module CModul
         Dim acDb As Database = ACAP.DocumentManager.MdiActiveDocument.Database
 
         ' The same document lock is needed here before the CogoPoint collection is changed.
-        ACAP.DocumentManager.MdiActiveDocument.LockDocument()
-
-        Using acTrans As Transaction = acDb.TransactionManager.StartTransaction()
+        Using docLock = ACAP.DocumentManager.MdiActiveDocument.LockDocument(),
+              acTrans As Transaction = acDb.TransactionManager.StartTransaction()
             ' Get the current drawing's CogoPoints collection
             Dim acCpc As CogoPointCollection = CivilApplication.ActiveDocument.CogoPoints
 

@@ -289,8 +289,8 @@ Public Class F_Align
         Try
             Dim acCurDb As Database = Application.DocumentManager.MdiActiveDocument.Database
             ' Writing to the drawing from a form event needs the document locked.
-            Application.DocumentManager.MdiActiveDocument.LockDocument()
-            Using acTrans As Transaction = acCurDb.TransactionManager.StartTransaction()
+            Using docLock = Application.DocumentManager.MdiActiveDocument.LockDocument(),
+                  acTrans As Transaction = acCurDb.TransactionManager.StartTransaction()
                 Dim acCivDoc As CivilDocument = CivilApplication.ActiveDocument
                 Dim acAlign As Alignment = acTrans.GetObject(grdData.Rows(grdData.CurrentCell.RowIndex).Cells(0).Value, OpenMode.ForWrite)
                 Dim acAlign1 As AlignmentLine = acAlign.Entities(grdLine.Item(colAClass.Index, grdLine.CurrentCell.RowIndex).Tag)
@@ -320,8 +320,8 @@ Public Class F_Align
     ''' </summary>
     Private Sub tsNumericLine_Click(sender As Object, e As EventArgs) Handles tsNumericLine.Click
         Dim acCurDb As Database = Application.DocumentManager.MdiActiveDocument.Database
-        Application.DocumentManager.MdiActiveDocument.LockDocument()
-        Using acTrans As Transaction = acCurDb.TransactionManager.StartTransaction()
+        Using docLock = Application.DocumentManager.MdiActiveDocument.LockDocument(),
+              acTrans As Transaction = acCurDb.TransactionManager.StartTransaction()
             Dim acCivDoc As CivilDocument = CivilApplication.ActiveDocument
             Dim acAlign As Alignment = acTrans.GetObject(grdData.Rows(grdData.CurrentCell.RowIndex).Cells(0).Value, OpenMode.ForWrite)
             For i = 0 To grdLine.RowCount - 1
@@ -367,8 +367,8 @@ Public Class F_Align
         If cmbPointGroup.Text = "" Then Exit Sub
         grdPoint.Rows.Clear()
         Dim acCurDb As Database = Application.DocumentManager.MdiActiveDocument.Database
-        Application.DocumentManager.MdiActiveDocument.LockDocument()
-        Using acTrans As Transaction = acCurDb.TransactionManager.StartTransaction()
+        Using docLock = Application.DocumentManager.MdiActiveDocument.LockDocument(),
+              acTrans As Transaction = acCurDb.TransactionManager.StartTransaction()
             Dim p As ObjectId = pointGroupIds(cmbPointGroup.SelectedIndex)
             Dim acCivDoc As CivilDocument = CivilApplication.ActiveDocument
             Dim acPointGroups As PointGroup = acTrans.GetObject(p, OpenMode.ForWrite)
@@ -454,8 +454,8 @@ Public Class F_Align
         Dim OldName As String = grdPoint.Rows(grdPoint.CurrentCell.RowIndex).Cells(2).Value
         If Not newName = "" Then
             Dim acCurDb As Database = Application.DocumentManager.MdiActiveDocument.Database
-            Application.DocumentManager.MdiActiveDocument.LockDocument()
-            Using acTrans As Transaction = acCurDb.TransactionManager.StartTransaction()
+            Using docLock = Application.DocumentManager.MdiActiveDocument.LockDocument(),
+                  acTrans As Transaction = acCurDb.TransactionManager.StartTransaction()
                 tsWork.Visible = True
                 tsWork.Value = 0
                 tsWork.Maximum = grdPoint.RowCount
@@ -654,8 +654,8 @@ Public Class F_Align
 
     Sub adTempPoint(ByVal pt As Point3d)
         Dim acCurDb As Database = Application.DocumentManager.MdiActiveDocument.Database
-        Application.DocumentManager.MdiActiveDocument.LockDocument()
-        Using acCurDb.TransactionManager.StartTransaction()
+        Using docLock = Application.DocumentManager.MdiActiveDocument.LockDocument(),
+              acTrans = acCurDb.TransactionManager.StartTransaction()
             Dim collection As CogoPointCollection = CivilApplication.ActiveDocument.CogoPoints
             Dim id As ObjectId = collection.Add(pt, True)
             Dim acCogoPoint As CogoPoint = id.GetObject(OpenMode.ForWrite)
@@ -804,8 +804,8 @@ Public Class F_Align
             Exit Sub
         Else
             Dim selID As ObjectId = strIdRes01.ObjectId
-            Application.DocumentManager.MdiActiveDocument.LockDocument()
-            Using mTransaction As Transaction = Application.DocumentManager.MdiActiveDocument.Database.TransactionManager.StartTransaction
+            Using docLock = Application.DocumentManager.MdiActiveDocument.LockDocument(),
+                  mTransaction As Transaction = Application.DocumentManager.MdiActiveDocument.Database.TransactionManager.StartTransaction
                 ' The last argument opens the structure even on a locked layer.
                 Dim mStructure As [Structure] = mTransaction.GetObject(selID, OpenMode.ForWrite, False, True)
                 ' Only X and Y come from the segment start; the structure keeps its elevation.

@@ -94,9 +94,8 @@ Partial Public Class F_Pipe
         ' in the "not a number" message.
         If IsNumeric(oNewDeth) = True Then
             ' Блокируем документ
-            Application.DocumentManager.MdiActiveDocument.LockDocument()
-
-            Using oTr As Transaction = Application.DocumentManager.MdiActiveDocument.Database.TransactionManager.StartTransaction
+            Using docLock = Application.DocumentManager.MdiActiveDocument.LockDocument(),
+                  oTr As Transaction = Application.DocumentManager.MdiActiveDocument.Database.TransactionManager.StartTransaction
                 Try
                     For z = 0 To grdStruct.SelectedRows.Count - 1
                         Dim oStruct As [Structure] = oTr.GetObject(grdStruct.Item(colSIDS.Index, grdStruct.SelectedRows(z).Index).Value, OpenMode.ForWrite)
@@ -130,9 +129,8 @@ Partial Public Class F_Pipe
 
         If IsNumeric(oNewDeth) = True Then
             ' Блокируем документ
-            Application.DocumentManager.MdiActiveDocument.LockDocument()
-
-            Using oTr As Transaction = Application.DocumentManager.MdiActiveDocument.Database.TransactionManager.StartTransaction
+            Using docLock = Application.DocumentManager.MdiActiveDocument.LockDocument(),
+                  oTr As Transaction = Application.DocumentManager.MdiActiveDocument.Database.TransactionManager.StartTransaction
                 For z = 0 To grdPipe.SelectedRows.Count - 1
                     Try
                         Dim oPipe As Pipe = oTr.GetObject(grdPipe.Item(colPIds.Index, grdPipe.SelectedRows(z).Index).Value, OpenMode.ForWrite)
@@ -194,9 +192,8 @@ Partial Public Class F_Pipe
             MsgBox("Укажите поверхность")
         Else
             ' Блокируем документ
-            Application.DocumentManager.MdiActiveDocument.LockDocument()
-
-            Using oTr As Transaction = Application.DocumentManager.MdiActiveDocument.Database.TransactionManager.StartTransaction
+            Using docLock = Application.DocumentManager.MdiActiveDocument.LockDocument(),
+                  oTr As Transaction = Application.DocumentManager.MdiActiveDocument.Database.TransactionManager.StartTransaction
                 For z = 0 To grdStruct.SelectedRows.Count - 1
                     Try
                         Dim oStruct As [Structure] = oTr.GetObject(grdStruct.Item(colSIDS.Index, grdStruct.SelectedRows(z).Index).Value, OpenMode.ForWrite)
@@ -226,9 +223,8 @@ Partial Public Class F_Pipe
             MsgBox("Укажите поверхность")
         Else
             ' Блокируем документ
-            Application.DocumentManager.MdiActiveDocument.LockDocument()
-
-            Using oTr As Transaction = Application.DocumentManager.MdiActiveDocument.Database.TransactionManager.StartTransaction
+            Using docLock = Application.DocumentManager.MdiActiveDocument.LockDocument(),
+                  oTr As Transaction = Application.DocumentManager.MdiActiveDocument.Database.TransactionManager.StartTransaction
                 For z = 0 To grdPipe.SelectedRows.Count - 1
                     Try
                         Dim oPipe As Pipe = oTr.GetObject(grdPipe.Item(colPIds.Index, grdPipe.SelectedRows(z).Index).Value, OpenMode.ForWrite)
@@ -253,9 +249,8 @@ Partial Public Class F_Pipe
     ''' </summary>
     Private Sub ToolStripMenuItem3_Click(sender As Object, e As EventArgs) Handles cSurfMove.Click, ToolStripMenuItem3.Click
         ' Блокируем документ
-        Application.DocumentManager.MdiActiveDocument.LockDocument()
-
-        Using oTr As Transaction = Application.DocumentManager.MdiActiveDocument.Database.TransactionManager.StartTransaction
+        Using docLock = Application.DocumentManager.MdiActiveDocument.LockDocument(),
+              oTr As Transaction = Application.DocumentManager.MdiActiveDocument.Database.TransactionManager.StartTransaction
             For z = 0 To grdStruct.SelectedRows.Count - 1
                 Try
                     Dim oStruct As [Structure] = oTr.GetObject(grdStruct.Item(colSIDS.Index, grdStruct.SelectedRows(z).Index).Value, OpenMode.ForWrite)
@@ -302,9 +297,8 @@ Partial Public Class F_Pipe
             MsgBox("Необходимо указать семейство и типоразмер")
         Else
             ' Блокируем документ
-            Application.DocumentManager.MdiActiveDocument.LockDocument()
-
-            Using oTr As Transaction = Application.DocumentManager.MdiActiveDocument.Database.TransactionManager.StartTransaction
+            Using docLock = Application.DocumentManager.MdiActiveDocument.LockDocument(),
+                  oTr As Transaction = Application.DocumentManager.MdiActiveDocument.Database.TransactionManager.StartTransaction
                 For z = 0 To grdPipe.SelectedRows.Count - 1
                     Try
                         Dim oPipe As Pipe = oTr.GetObject(grdPipe.Item(colPIds.Index, grdPipe.SelectedRows(z).Index).Value, OpenMode.ForWrite)
@@ -335,9 +329,8 @@ Partial Public Class F_Pipe
             MsgBox("Необходимо указать семейство и типоразмер")
         Else
             ' Блокируем документ
-            Application.DocumentManager.MdiActiveDocument.LockDocument()
-
-            Using oTr As Transaction = Application.DocumentManager.MdiActiveDocument.Database.TransactionManager.StartTransaction
+            Using docLock = Application.DocumentManager.MdiActiveDocument.LockDocument(),
+                  oTr As Transaction = Application.DocumentManager.MdiActiveDocument.Database.TransactionManager.StartTransaction
                 For z = 0 To grdStruct.SelectedRows.Count - 1
                     Try
                         Dim oStruct As [Structure] = oTr.GetObject(grdStruct.Item(colSIDS.Index, grdStruct.SelectedRows(z).Index).Value, OpenMode.ForWrite)

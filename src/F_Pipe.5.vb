@@ -136,8 +136,8 @@ Partial Public Class F_Pipe
         Dim v As Object = InputBox("Поднять - положительное значение." & vbCrLf & "Опустить - отрицательное значение.", "Поднять / опустить трубу")
         If IsNumeric(v) Then
             ' Writes made from the form need the document locked.
-            Application.DocumentManager.MdiActiveDocument.LockDocument()
-            Using tr As Transaction = Application.DocumentManager.MdiActiveDocument.Database.TransactionManager.StartTransaction
+            Using docLock = Application.DocumentManager.MdiActiveDocument.LockDocument(),
+                  tr As Transaction = Application.DocumentManager.MdiActiveDocument.Database.TransactionManager.StartTransaction
                 For i = 0 To grdPipe.SelectedRows.Count - 1
                     ' Each pipe is tried separately. A failing one shows its message, and the rest
                     ' are still changed and committed.
@@ -167,8 +167,8 @@ Partial Public Class F_Pipe
     Private Sub НазначитьОтметкуТрубеToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles НазначитьОтметкуТрубеToolStripMenuItem.Click, pLevel.Click
         Dim v As Object = InputBox("Укажите отметку", "Назначить отметку трубе")
         If IsNumeric(v) Then
-            Application.DocumentManager.MdiActiveDocument.LockDocument()
-            Using tr As Transaction = Application.DocumentManager.MdiActiveDocument.Database.TransactionManager.StartTransaction
+            Using docLock = Application.DocumentManager.MdiActiveDocument.LockDocument(),
+                  tr As Transaction = Application.DocumentManager.MdiActiveDocument.Database.TransactionManager.StartTransaction
                 For i = 0 To grdPipe.SelectedRows.Count - 1
                     Try
                         Dim P As Pipe = tr.GetObject(grdPipe(colPIds.Index, grdPipe.SelectedRows(i).Index).Value, OpenMode.ForWrite)
@@ -197,8 +197,8 @@ Partial Public Class F_Pipe
     Private Sub ПоднятьОпуститьКолодецToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ПоднятьОпуститьКолодецToolStripMenuItem.Click, cUpDown.Click
         Dim v As Object = InputBox("Поднять - положительное значение." & vbCrLf & "Опустить - отрицательное значение.", "Поднять / опустить крышку колодца")
         If IsNumeric(v) Then
-            Application.DocumentManager.MdiActiveDocument.LockDocument()
-            Using tr As Transaction = Application.DocumentManager.MdiActiveDocument.Database.TransactionManager.StartTransaction
+            Using docLock = Application.DocumentManager.MdiActiveDocument.LockDocument(),
+                  tr As Transaction = Application.DocumentManager.MdiActiveDocument.Database.TransactionManager.StartTransaction
                 For i = 0 To grdStruct.SelectedRows.Count - 1
                     Try
                         Dim C As [Structure] = tr.GetObject(grdStruct(colSIDS.Index, grdStruct.SelectedRows(i).Index).Value, OpenMode.ForWrite)
@@ -226,8 +226,8 @@ Partial Public Class F_Pipe
     Private Sub НазначитьОтметкуКолодцуToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles НазначитьОтметкуКолодцуToolStripMenuItem.Click, cLevel.Click
         Dim v As Object = InputBox("Укажите отметку", "Назначить отметку колодцу")
         If IsNumeric(v) Then
-            Application.DocumentManager.MdiActiveDocument.LockDocument()
-            Using tr As Transaction = Application.DocumentManager.MdiActiveDocument.Database.TransactionManager.StartTransaction
+            Using docLock = Application.DocumentManager.MdiActiveDocument.LockDocument(),
+                  tr As Transaction = Application.DocumentManager.MdiActiveDocument.Database.TransactionManager.StartTransaction
                 For i = 0 To grdStruct.SelectedRows.Count - 1
                     Try
                         Dim C As [Structure] = tr.GetObject(grdStruct(colSIDS.Index, grdStruct.SelectedRows(i).Index).Value, OpenMode.ForWrite)
@@ -263,8 +263,8 @@ Partial Public Class F_Pipe
 
         ' Nothing is prompted when no pipe rows are selected.
         If grdPipe.SelectedRows.Count > 0 Then
-            Application.DocumentManager.MdiActiveDocument.LockDocument()
-            Using tr As Transaction = Application.DocumentManager.MdiActiveDocument.Database.TransactionManager.StartTransaction
+            Using docLock = Application.DocumentManager.MdiActiveDocument.LockDocument(),
+                  tr As Transaction = Application.DocumentManager.MdiActiveDocument.Database.TransactionManager.StartTransaction
                 Dim ed As Editor = Application.DocumentManager.MdiActiveDocument.Editor
                 Dim opt As New PromptEntityOptions(vbLf & "Выберите трубу")
                 opt.SetRejectMessage(vbLf & "Должна быть труба")

@@ -268,10 +268,10 @@ Partial Public Class F_Pipe
         If IsNumeric(r) Then
             Dim doc As Autodesk.AutoCAD.ApplicationServices.Document = Application.DocumentManager.MdiActiveDocument
             ' Writing to the drawing from a form event needs the document locked.
-            doc.LockDocument()
             Dim db As Database = doc.Database
             Dim st As [Structure]
-            Using tr As Transaction = db.TransactionManager.StartTransaction
+            Using docLock = doc.LockDocument(),
+                  tr As Transaction = db.TransactionManager.StartTransaction
                 Try
                     For I = 0 To grdStruct.SelectedRows.Count - 1
                         ' The last argument forces structures on locked layers to open for write
@@ -304,9 +304,9 @@ Partial Public Class F_Pipe
             Dim per As PromptEntityResult = ed.GetEntity(peo)
             If per.Status <> PromptStatus.OK Then Exit While
             Dim doc As Autodesk.AutoCAD.ApplicationServices.Document = Application.DocumentManager.MdiActiveDocument
-            doc.LockDocument()
             Dim db As Database = doc.Database
-            Using tr As Transaction = Application.DocumentManager.MdiActiveDocument.Database.TransactionManager.StartTransaction
+            Using docLock = doc.LockDocument(),
+                  tr As Transaction = Application.DocumentManager.MdiActiveDocument.Database.TransactionManager.StartTransaction
                 Dim pvprt As Autodesk.Civil.DatabaseServices.ProfileViewPart = CType(tr.GetObject(per.ObjectId, OpenMode.ForRead), Autodesk.Civil.DatabaseServices.ProfileViewPart)
                 Dim po As Part = CType(tr.GetObject(pvprt.ModelPartId, OpenMode.ForRead), Part)
                 Dim pvids As ObjectIdCollection = po.GetProfileViewsDisplayingMe()

@@ -22,9 +22,8 @@ Partial Public Class F_Pipe
             Dim IdPoint As ObjectId = per.ObjectId
 
             ' A form event has to lock the document before it writes to the drawing.
-            Application.DocumentManager.MdiActiveDocument.LockDocument()
-
-            Using trans As Transaction = Application.DocumentManager.MdiActiveDocument.Database.TransactionManager.StartTransaction()
+            Using docLock = Application.DocumentManager.MdiActiveDocument.LockDocument(),
+                  trans As Transaction = Application.DocumentManager.MdiActiveDocument.Database.TransactionManager.StartTransaction()
                 ' The last argument opens the manhole even when it sits on a locked layer.
                 Dim K As [Structure] = DirectCast(trans.GetObject(IdPoint, OpenMode.ForWrite, False, True), [Structure])
                 Dim str As String = InputBox("Укажите новое имя '" & K.Description & "'", "Переименовать колодец", K.Description)
@@ -52,8 +51,8 @@ Partial Public Class F_Pipe
             MsgBox("Укажите трассу")
             Exit Sub
         End If
-        Application.DocumentManager.MdiActiveDocument.LockDocument()
-        Using trans As Transaction = Application.DocumentManager.MdiActiveDocument.Database.TransactionManager.StartTransaction()
+        Using docLock = Application.DocumentManager.MdiActiveDocument.LockDocument(),
+              trans As Transaction = Application.DocumentManager.MdiActiveDocument.Database.TransactionManager.StartTransaction()
             ' Each row has its own Try, so a row that fails shows its message and the others still
             ' get the alignment. Everything is committed together at the end.
             For k As Integer = 0 To grdStruct.SelectedRows.Count - 1
@@ -76,8 +75,8 @@ Partial Public Class F_Pipe
             MsgBox("Укажите трассу")
             Exit Sub
         End If
-        Application.DocumentManager.MdiActiveDocument.LockDocument()
-        Using trans As Transaction = Application.DocumentManager.MdiActiveDocument.Database.TransactionManager.StartTransaction()
+        Using docLock = Application.DocumentManager.MdiActiveDocument.LockDocument(),
+              trans As Transaction = Application.DocumentManager.MdiActiveDocument.Database.TransactionManager.StartTransaction()
             ' Same as for manholes: a failing pipe does not stop the rest.
             For k As Integer = 0 To grdPipe.SelectedRows.Count - 1
                 Try
@@ -133,8 +132,8 @@ Partial Public Class F_Pipe
             MsgBox("Необходимо указать стиль трубы")
             Return
         End If
-        Application.DocumentManager.MdiActiveDocument.LockDocument()
-        Using trans As Transaction = Application.DocumentManager.MdiActiveDocument.Database.TransactionManager.StartTransaction()
+        Using docLock = Application.DocumentManager.MdiActiveDocument.LockDocument(),
+              trans As Transaction = Application.DocumentManager.MdiActiveDocument.Database.TransactionManager.StartTransaction()
             For k As Integer = 0 To grdPipe.SelectedRows.Count - 1
                 Try
                     Dim conPipe As Pipe = DirectCast(trans.GetObject(CObj(grdPipe(colPIds.Index, grdPipe.SelectedRows(k).Index).Value), OpenMode.ForWrite, False, True), Pipe)
@@ -153,8 +152,8 @@ Partial Public Class F_Pipe
             MsgBox("Необходимо указать стиль колодца")
             Return
         End If
-        Application.DocumentManager.MdiActiveDocument.LockDocument()
-        Using trans As Transaction = Application.DocumentManager.MdiActiveDocument.Database.TransactionManager.StartTransaction()
+        Using docLock = Application.DocumentManager.MdiActiveDocument.LockDocument(),
+              trans As Transaction = Application.DocumentManager.MdiActiveDocument.Database.TransactionManager.StartTransaction()
             For k As Integer = 0 To grdStruct.SelectedRows.Count - 1
                 Try
                     Dim conStruct As [Structure] = DirectCast(trans.GetObject(CObj(grdStruct(colSIDS.Index, grdStruct.SelectedRows(k).Index).Value), OpenMode.ForWrite, False, True), [Structure])
@@ -170,8 +169,8 @@ Partial Public Class F_Pipe
     End Sub
 
     Private Sub УдалитьСетьToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles УдалитьСетьToolStripMenuItem.Click
-        Application.DocumentManager.MdiActiveDocument.LockDocument()
-        Using trans As Transaction = Application.DocumentManager.MdiActiveDocument.Database.TransactionManager.StartTransaction()
+        Using docLock = Application.DocumentManager.MdiActiveDocument.LockDocument(),
+              trans As Transaction = Application.DocumentManager.MdiActiveDocument.Database.TransactionManager.StartTransaction()
             Dim oCivdoc As CivilDocument = CivilApplication.ActiveDocument
             Dim networkCol As ObjectIdCollection = oCivdoc.GetPipeNetworkIds()
             ' Relies on cmbNetwork listing networks in the order of GetPipeNetworkIds.
@@ -198,8 +197,8 @@ Partial Public Class F_Pipe
     End Sub
 
     Private Sub УдалитьПоверхностьToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles УдалитьПоверхностьToolStripMenuItem.Click
-        Application.DocumentManager.MdiActiveDocument.LockDocument()
-        Using trans As Transaction = Application.DocumentManager.MdiActiveDocument.Database.TransactionManager.StartTransaction()
+        Using docLock = Application.DocumentManager.MdiActiveDocument.LockDocument(),
+              trans As Transaction = Application.DocumentManager.MdiActiveDocument.Database.TransactionManager.StartTransaction()
             Dim oCivdoc As CivilDocument = CivilApplication.ActiveDocument
             Dim oSurface As Autodesk.Civil.DatabaseServices.Surface = TryCast(trans.GetObject(surfCol(cmbSurfase.SelectedIndex), OpenMode.ForWrite), Autodesk.Civil.DatabaseServices.Surface)
             Dim Res As MsgBoxResult = MsgBox("Удалить поверхность " & oSurface.Name, vbYesNo + vbQuestion, "Удаление")
@@ -290,8 +289,8 @@ Partial Public Class F_Pipe
         End If
         Dim a As Integer = 1
         Dim doc As Autodesk.AutoCAD.ApplicationServices.Document = Application.DocumentManager.MdiActiveDocument
-        doc.LockDocument()
-        Using trans As Transaction = doc.Database.TransactionManager.StartTransaction()
+        Using docLock = doc.LockDocument(),
+              trans As Transaction = doc.Database.TransactionManager.StartTransaction()
             ' Walks Rows rather than SelectedRows, so numbers follow the order shown in the grid
             ' (for example after sorting), not the order of selection.
             For i As Integer = 0 To grdStruct.Rows.Count - 1

@@ -42,8 +42,8 @@ Partial Public Class F_Pipe
                             If grdStruct.CurrentCell.ColumnIndex = colSPrim.Index Then
                                 ' The document lock is needed to write to the database from a form
                                 ' event rather than a command.
-                                Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.LockDocument()
-                                Using trns As Transaction = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.Database.TransactionManager.StartTransaction()
+                                Using docLock = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.LockDocument(),
+                                      trns As Transaction = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.Database.TransactionManager.StartTransaction()
                                     Try
                                         ' colSIDS holds the structure ObjectId. Passing True as
                                         ' the last argument opens structures on locked layers too.
@@ -72,8 +72,8 @@ Partial Public Class F_Pipe
         ' Only edits in the description column reach the drawing. The row is taken from the
         ' current cell.
         If grdStruct.CurrentCell.ColumnIndex = colSPrim.Index Then
-            Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.LockDocument()
-            Using trns As Transaction = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.Database.TransactionManager.StartTransaction()
+            Using docLock = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.LockDocument(),
+                  trns As Transaction = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.Database.TransactionManager.StartTransaction()
                 Try
                     Dim fStruct As [Structure] = trns.GetObject(CType(grdStruct(colSIDS.Index, grdStruct.CurrentCell.RowIndex).Value, ObjectId), OpenMode.ForWrite, False, True)
                     fStruct.Description = grdStruct(colSPrim.Index, grdStruct.CurrentCell.RowIndex).Value
@@ -273,8 +273,8 @@ Partial Public Class F_Pipe
             If per.Status <> PromptStatus.OK Then Return
             Dim sid As ObjectId = per.ObjectId
 
-            Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.LockDocument()
-            Using trns As Transaction = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.Database.TransactionManager.StartTransaction()
+            Using docLock = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.LockDocument(),
+                  trns As Transaction = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.Database.TransactionManager.StartTransaction()
                 Try
                     Dim fStruct As [Structure] = trns.GetObject(sid, OpenMode.ForWrite, False, True)
                     fStruct.Description = vl
@@ -299,9 +299,9 @@ Partial Public Class F_Pipe
             Dim rs As PromptEntityResult = ed.GetEntity(peo)
             If rs.Status <> PromptStatus.OK Then Return
             'писать
-            Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.LockDocument()
             Dim doceb0 As Database = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.Database
-            Using tr As Transaction = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.Database.TransactionManager.StartTransaction()
+            Using docLock = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.LockDocument(),
+                  tr As Transaction = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.Database.TransactionManager.StartTransaction()
                 Dim structure0 As ProfileViewPart = tr.GetObject(rs.ObjectId, OpenMode.ForRead)
                 ' The profile view part is resolved to its model part. A pipe part fails the cast
                 ' to Structure below, and the message is shown.
@@ -462,8 +462,8 @@ Partial Public Class F_Pipe
         Dim s1 As String = InputBox("Введите текст:")
 
         If s1 <> "" Then
-            Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.LockDocument()
-            Using trns As Transaction = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.Database.TransactionManager.StartTransaction()
+            Using docLock = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.LockDocument(),
+                  trns As Transaction = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.Database.TransactionManager.StartTransaction()
                 ' All selected rows are updated in one transaction. A row whose write fails is
                 ' skipped without a message.
                 For k As Integer = 0 To grdStruct.SelectedRows.Count - 1 Step 1

@@ -18,8 +18,8 @@ Partial Public Class F_Pipe
         Dim db As Database = doc.Database
         ' The document must be locked to write to the drawing from a form rather than from a
         ' command.
-        doc.LockDocument()
-        Using tr As Transaction = db.TransactionManager.StartTransaction
+        Using docLock = doc.LockDocument(),
+              tr As Transaction = db.TransactionManager.StartTransaction
             For i As Integer = 0 To Me.grdStruct.SelectedRows.Count - 1
                 Try
                     ' Only rows with an empty route cell are changed. In VB, Nothing = "" is True,
@@ -180,8 +180,8 @@ Partial Public Class F_Pipe
         Me.btnRename.Enabled = False
         Dim doc As Autodesk.AutoCAD.ApplicationServices.Document = Application.DocumentManager.MdiActiveDocument
         Dim db As Database = doc.Database
-        doc.LockDocument()
-        Using tr As Transaction = db.TransactionManager.StartTransaction
+        Using docLock = doc.LockDocument(),
+              tr As Transaction = db.TransactionManager.StartTransaction
             Me.tsProgress.Visible = True
             Me.tsProgress.Maximum = Me.grdImya.Rows.Count
             Me.tsProgress.Value = 0
@@ -339,8 +339,8 @@ Partial Public Class F_Pipe
     Private Sub tsDescrToName_Click(sender As Object, e As EventArgs) Handles tsDescrToName.Click
         Dim doc As Autodesk.AutoCAD.ApplicationServices.Document = Application.DocumentManager.MdiActiveDocument
         Dim db As Database = doc.Database
-        doc.LockDocument()
-        Using tr As Transaction = db.TransactionManager.StartTransaction
+        Using docLock = doc.LockDocument(),
+              tr As Transaction = db.TransactionManager.StartTransaction
             For i As Integer = 0 To Me.grdStruct.SelectedRows.Count - 1
                 Try
                     Dim myStruct As [Structure]

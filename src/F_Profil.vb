@@ -130,10 +130,9 @@ Public Class F_Profil
         Dim doc As Document = Core.Application.DocumentManager.MdiActiveDocument
         Dim db As Database = doc.Database
         ' The document has to be locked before the database is written from a form event.
-        doc.LockDocument()
-
         ' Начало транзакции
-        Using tr As Transaction = db.TransactionManager.StartTransaction()
+        Using docLock = doc.LockDocument(),
+              tr As Transaction = db.TransactionManager.StartTransaction()
             ' Получаем объект вида профиля по ID
             Dim profileView As ProfileView = TryCast(tr.GetObject(selectedProfileViewId, OpenMode.ForWrite), ProfileView)
             If profileView IsNot Nothing Then

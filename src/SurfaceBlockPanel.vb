@@ -75,9 +75,8 @@ Public Class SurfaceBlockPanel
         Dim civilDoc As CivilDocument = CivilApplication.ActiveDocument
         Dim acDb As Database = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.Database
         Dim ed As Editor = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.Editor
-        Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.LockDocument()
-
-        Using tr As Transaction = acDb.TransactionManager.StartTransaction()
+        Using docLock = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.LockDocument(),
+              tr As Transaction = acDb.TransactionManager.StartTransaction()
             ' Найдём ID выбранной поверхности по имени
             Dim selectedSurfaceId As ObjectId = ObjectId.Null
             For Each id As ObjectId In civilDoc.GetSurfaceIds()

@@ -275,8 +275,8 @@ Public Class ucPipeNetworkItem
         Dim db As Database = doc.Database
         ' The panel runs outside a command, so the document must be locked before the database is
         ' written.
-        doc.LockDocument()
-        Using tr = db.TransactionManager.StartTransaction()
+        Using docLock = doc.LockDocument(),
+              tr = db.TransactionManager.StartTransaction()
             Dim net As Network = TryCast(tr.GetObject(_networkId, OpenMode.ForWrite), Network)
             ' Exiting here disposes the transaction uncommitted, so nothing is added.
             If net Is Nothing Then Exit Sub
@@ -325,8 +325,8 @@ Public Class ucPipeNetworkItem
         Dim sPt2 As New Point3d(sX2, sY2, sZ2)
 
         Dim db As Database = doc.Database
-        doc.LockDocument()
-        Using tr = db.TransactionManager.StartTransaction()
+        Using docLock = doc.LockDocument(),
+              tr = db.TransactionManager.StartTransaction()
             Dim net As Network = TryCast(tr.GetObject(_networkId, OpenMode.ForWrite), Network)
             If net Is Nothing Then Exit Sub
             Dim pid As ObjectId = ObjectId.Null
@@ -368,8 +368,8 @@ Public Class ucPipeNetworkItem
         Dim ari As Double = numDeth.Value
         Dim db As Database = doc.Database
         Dim stItem As ComboItem = TryCast(cboStructPart.SelectedItem, ComboItem)
-        doc.LockDocument()
-        Using tr As Transaction = db.TransactionManager.StartTransaction()
+        Using docLock = doc.LockDocument(),
+              tr As Transaction = db.TransactionManager.StartTransaction()
             Dim net As Network = TryCast(tr.GetObject(_networkId, OpenMode.ForWrite), Network)
             If net Is Nothing Then Exit Sub
 
@@ -462,8 +462,8 @@ Public Class ucPipeNetworkItem
     Public Sub DeleteNetworkWithAllParts(ByVal networkId As ObjectId)
         Dim doc As Document = Core.Application.DocumentManager.MdiActiveDocument
         Dim db As Database = doc.Database
-        doc.LockDocument()
-        Using tr As Transaction = db.TransactionManager.StartTransaction()
+        Using docLock = doc.LockDocument(),
+              tr As Transaction = db.TransactionManager.StartTransaction()
             Dim net As Network = TryCast(tr.GetObject(networkId, OpenMode.ForWrite), Network)
             If net Is Nothing Then Exit Sub
             Dim pipeIds As ObjectIdCollection = net.GetPipeIds()

@@ -6,6 +6,7 @@ Imports Autodesk.AutoCAD.Geometry
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 Public MustInherit Class HostTest
+    Implements IDisposable
     Protected ReadOnly Doc As Autodesk.AutoCAD.ApplicationServices.Document
 
     Protected Sub New()
@@ -35,6 +36,13 @@ Public MustInherit Class HostTest
     Protected Function Entities(Of T As Entity)() As List(Of T)
         Return Db.IdsOf(Of T)().Select(Function(i) CType(i.GetObject(OpenMode.ForRead), T)).ToList()
     End Function
+
+    ''' <summary>Every job releases the document locks it takes.</summary>
+    Public Sub Dispose() Implements IDisposable.Dispose
+        For Each d As Autodesk.AutoCAD.ApplicationServices.Document In Autodesk.AutoCAD.ApplicationServices.Application.DocumentManager
+            Assert.Equal(Autodesk.AutoCAD.ApplicationServices.DocumentLockMode.NotLocked, d.LockMode())
+        Next
+    End Sub
 End Class
 
 ''' <summary>Answers the modal dialogs (MsgBox, InputBox) that the code under test shows, in order:

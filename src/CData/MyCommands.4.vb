@@ -26,9 +26,9 @@ Partial Public Class MyCommands
             ' always a Polyline.
             Dim id As ObjectId = res.ObjectId 'Get the selection
 
-            Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.LockDocument()
             Dim Gv As Polyline
-            Using acTrans As Transaction = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.Database.TransactionManager.StartTransaction()
+            Using docLock = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.LockDocument(),
+                  acTrans As Transaction = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.Database.TransactionManager.StartTransaction()
                 ' Passing True for openErased lets an erased polyline still be opened rather than
                 ' throwing.
                 Gv = acTrans.GetObject(id, OpenMode.ForWrite, False, True)
@@ -68,9 +68,8 @@ Partial Public Class MyCommands
 
             Dim id As ObjectId = res.ObjectId 'Get the selection
 
-            Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.LockDocument()
-
-            Using acTrans As Transaction = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.Database.TransactionManager.StartTransaction()
+            Using docLock = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.LockDocument(),
+                  acTrans As Transaction = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.Database.TransactionManager.StartTransaction()
                 Dim pst As [Structure] = acTrans.GetObject(id, OpenMode.ForWrite, False, True)
                 ' The current description is shown in the prompt and also offered as the default
                 ' text. An empty answer, which includes Cancel, leaves it unchanged.
@@ -101,9 +100,9 @@ Partial Public Class MyCommands
             Dim res As PromptEntityResult = ed.GetEntity(opt)
             If res.Status <> PromptStatus.OK Then Exit Sub 'User cancelled selection, so do nothing
 
-            Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.LockDocument()
             Dim db As Database = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.Database
-            Using acTrans As Transaction = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.Database.TransactionManager.StartTransaction()
+            Using docLock = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.LockDocument(),
+                  acTrans As Transaction = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.Database.TransactionManager.StartTransaction()
                 Dim pvPart As ProfileViewPart = acTrans.GetObject(res.ObjectId, OpenMode.ForRead)
                 Dim model As Part = acTrans.GetObject(pvPart.ModelPartId, OpenMode.ForRead)
                 Dim idsOfProfileViewsDisplayingMe = model.GetProfileViewsDisplayingMe()

@@ -6,9 +6,20 @@ Imports System.Windows.Forms
 
 Namespace Autodesk.AutoCAD.ApplicationServices
 
+    Public Enum DocumentLockMode
+        NotLocked = 0
+        Write = 1
+    End Enum
+
+    ''' <summary>Holds its document locked until it is disposed.</summary>
     Public Class DocumentLock
         Implements IDisposable
+        Private doc As Document
+        Friend Sub New(d As Document)
+            doc = d : d.Locks += 1
+        End Sub
         Public Sub Dispose() Implements IDisposable.Dispose
+            If doc IsNot Nothing Then doc.Locks -= 1 : doc = Nothing
         End Sub
     End Class
 
@@ -16,6 +27,7 @@ Namespace Autodesk.AutoCAD.ApplicationServices
         Public ReadOnly Property Database As Database
         Public ReadOnly Property Editor As Editor
         Public Property Name As String
+        Friend Locks As Integer
         Public Sub New(db As Database, name As String)
             Database = db : Me.Name = name
             Editor = New Editor(Me)
@@ -26,7 +38,10 @@ Namespace Autodesk.AutoCAD.ApplicationServices
             End Get
         End Property
         Public Function LockDocument() As DocumentLock
-            Return New DocumentLock()
+            Return New DocumentLock(Me)
+        End Function
+        Public Function LockMode() As DocumentLockMode
+            Return If(Locks > 0, DocumentLockMode.Write, DocumentLockMode.NotLocked)
         End Function
         ''' <summary>Queues the text in front of the input, as if typed; a space or newline ends a word.</summary>
         Public Sub SendStringToExecute(command As String, activate As Boolean, wrapUpInactiveDoc As Boolean, echoCommand As Boolean)

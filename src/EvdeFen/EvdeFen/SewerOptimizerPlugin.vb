@@ -71,9 +71,8 @@ Public Class SewerOptimizerPlugin
 
         ' The command runs from a modeless dialog, so the document has to be locked before the
         ' database is changed.
-        doc.LockDocument()
-
-        Using tr = db.TransactionManager.StartTransaction()
+        Using docLock = doc.LockDocument(),
+              tr = db.TransactionManager.StartTransaction()
             Dim tin = DirectCast(tr.GetObject(surfaceId, OpenMode.ForRead), TinSurface)
             BuildGraphFromDrawing(tr, db, trackLayerName, nodes, edges, settings.MergeTolerance)
 
