@@ -535,7 +535,8 @@ Public Class F_Align
                     ' crossings get the prefixes 0- and 1-, like a start and an end. An ordinary
                     ' label resets it to 0. The value is also kept in the row tag.
                     If count = 2 Then count = 0
-                    ' The cast expects every entity of the alignment to be a straight line.
+                    ' Arcs and spirals are skipped, as in UpdAlign; only straight lines are summed.
+                    If Not TypeOf acAlign.Entities(j) Is AlignmentLine Then Continue For
                     Dim acAlign1 As AlignmentLine = acAlign.Entities(j)
                     If po.Contains(acAlign1.CurveGroupIndex) Then
                         ' Area is length times the width text. Example: length 12.5 and width 1.25
@@ -706,6 +707,7 @@ Public Class F_Align
                             AllPoint.SetValue(ptt, o)
                         Next
                         For j As Integer = 0 To acAlign.Entities.Count - 1
+                            If Not TypeOf acAlign.Entities(j) Is AlignmentLine Then Continue For
                             Dim acAlign1 As AlignmentLine = acAlign.Entities(j)
                             Dim acST As Point2d = acAlign1.StartPoint
                             Dim acEN As Point2d = acAlign1.EndPoint
@@ -761,34 +763,35 @@ Public Class F_Align
             Dim Res As PromptEntityResult = edify.GetEntity(Opts)
 
             If Res.Status = PromptStatus.OK Then
+                ' The surface stays open in this transaction while the points are added.
                 Using Trx As Transaction = docs.TransactionManager.StartTransaction
                     Try
                         SelSur = TryCast(Trx.GetObject(Res.ObjectId, OpenMode.ForRead), TinSurface)
-                        Trx.Commit()
                     Catch ex As Autodesk.AutoCAD.Runtime.Exception
                         edify.WriteMessage("Ошибка при обработке поверхности: " & ex.Message)
                         Trx.Abort()
                     End Try
+                    tsWork.Visible = True
+                    tsWork.Value = 0
+                    tsWork.Maximum = grdShurf.RowCount
+                    For i As Integer = 0 To grdShurf.RowCount - 1
+                        Dim pt As Point3d
+                        Try
+                            ' If the elevation lookup throws, the point is placed at elevation zero.
+                            pt = New Point3d(CDbl(grdShurf.Item(colShAX.Index, i).Value), CDbl(grdShurf.Item(colShAY.Index, i).Value), SelSur.FindElevationAtXY(CDbl(grdShurf.Item(colShAX.Index, i).Value), CDbl(grdShurf.Item(colShAY.Index, i).Value)))
+                        Catch ex As Autodesk.AutoCAD.Runtime.Exception
+                            pt = New Point3d(CDbl(grdShurf.Item(colShAX.Index, i).Value), CDbl(grdShurf.Item(colShAY.Index, i).Value), 0)
+                        End Try
+                        adPoint(pt, "", grdShurf.Item(colShurfName.Index, i).Value, "")
+                        tsWork.Value = i + 1
+                        System.Windows.Forms.Application.DoEvents()
+                    Next
+                    Trx.Commit()
                 End Using
             Else
                 edify.WriteMessage("Отменено пользователем.")
                 Exit Sub
             End If
-            tsWork.Visible = True
-            tsWork.Value = 0
-            tsWork.Maximum = grdShurf.RowCount
-            For i As Integer = 0 To grdShurf.RowCount - 1
-                Dim pt As Point3d
-                Try
-                    ' If the elevation lookup throws, the point is placed at elevation zero.
-                    pt = New Point3d(CDbl(grdShurf.Item(colShAX.Index, i).Value), CDbl(grdShurf.Item(colShAY.Index, i).Value), SelSur.FindElevationAtXY(CDbl(grdShurf.Item(colShAX.Index, i).Value), CDbl(grdShurf.Item(colShAY.Index, i).Value)))
-                Catch ex As Autodesk.AutoCAD.Runtime.Exception
-                    pt = New Point3d(CDbl(grdShurf.Item(colShAX.Index, i).Value), CDbl(grdShurf.Item(colShAY.Index, i).Value), 0)
-                End Try
-                adPoint(pt, "", grdShurf.Item(colShurfName.Index, i).Value, "")
-                tsWork.Value = i + 1
-                System.Windows.Forms.Application.DoEvents()
-            Next
             PointTable()
             tsWork.Visible = False
         End If

@@ -1,6 +1,6 @@
 ' Issue 6: the alignments form F_Align (command CAlign, licensed: the form is opened directly) on
 ' tests/data/alignform.drawing: alignments T1 (4 lines, 250), T12 (2 lines from station 1000, 110) and
-' A3 (1 line, 10); point groups Шурфы (points 1-3) and Пустая; a TIN surface; a structure К1.
+' A3 (a line and a quarter arc of radius 10, 25.71); point groups Шурфы (points 1-3) and Пустая; a TIN surface; a structure К1.
 Imports System.Collections.Specialized
 Imports Autodesk.AutoCAD.DatabaseServices
 Imports Autodesk.AutoCAD.Geometry
@@ -58,9 +58,9 @@ Public Class AlignFormTests
     <Fact>
     Public Sub LoadListsAlignmentsLabelVariantsAndPointGroups()
         Dim f = Open("Труба", "Кабель")
-        Assert.Equal("Суммарная длина - 370.00", f.Text)
+        Assert.Equal("Суммарная длина - 385.71", f.Text)
         Assert.Equal({"T1", "T12", "A3"}, Column(f.grdData, 1))
-        Assert.Equal({"250.00", "110.00", "10.00"}, Column(f.grdData, 2))
+        Assert.Equal({"250.00", "110.00", "25.71"}, Column(f.grdData, 2))
         Assert.Equal({"Основной", "Основной", "Основной"}, Column(f.grdData, 3))
         Assert.Equal(Align("T12").ObjectId, f.grdData.Item(0, 1).Value)
         Assert.Equal({"Кабель", "Труба"}, f.colAMetka.Items.Cast(Of String)().OrderBy(Function(x) x))
@@ -274,6 +274,10 @@ Public Class AlignFormTests
                       "T12 0.00 100.00 Ш-1 100.00 1000", "T12 30.00 140.00 Ш-1 61.01 1050", "T12 30.00 200.00 Ш-1 1.41 1110"}, rows.OrderBy(Function(s) s))
         Assert.Equal({"Ш-1", "Ш-1", "Ш-1", "Ш-1", "Ш-2", "Ш-2", "Ш-2", "Ш-2"}, Column(f.grdShurf, f.colShurfName.Index))
         Assert.Equal(" 8", f.grdShurf.Rows(7).HeaderCell.Value)
+        ' A3's arc is left out, as the segment list leaves it out.
+        f.txtShurfFiltr.Text = "A3"
+        f.tsAnaliz.PerformClick()
+        Assert.Equal({"0", "10"}, Column(f.grdShurf, f.colShPK.Index).OrderBy(Function(s) s))
         f.Close()
     End Sub
 
