@@ -220,7 +220,8 @@ Public Class F_Collisions
     Handles rtbLog.MouseDoubleClick
 
         Dim pos = rtbLog.GetCharIndexFromPosition(e.Location)
-        Dim line = rtbLog.GetLineFromCharIndex(pos)
+        ' The entry is counted by line breaks in the text, as a long entry wraps onto more display lines.
+        Dim line = rtbLog.Text.Substring(0, pos).Count(Function(c) c = ControlChars.Lf)
 
         If line < 0 OrElse line >= _lastResults.Count Then Return
         Dim r = _lastResults(line)

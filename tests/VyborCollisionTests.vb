@@ -296,10 +296,12 @@ Public Class VyborCollisionTests
             HostSession.Feed(alId.Handle.ToString())
             f.btnAnalyze.PerformClick()
             Dim before = Markers().Count
-            Dim pos = f.rtbLog.GetPositionFromCharIndex(f.rtbLog.GetFirstCharIndexFromLine(1))
+            ' A narrow log wraps each entry onto several display lines.
+            f.rtbLog.Width = 150
+            Dim pos = f.rtbLog.GetPositionFromCharIndex(f.rtbLog.Text.IndexOf("[1]"))
             GetType(Control).GetMethod("OnMouseDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).
                 Invoke(f.rtbLog, {New MouseEventArgs(MouseButtons.Left, 2, pos.X + 2, pos.Y + 2, 0)})
-            ' Line 1: the circle's collision at 50,-7; a 60 m window there and a red 10 m marker.
+            ' Entry 1: the circle's collision at 50,-7; a 60 m window there and a red 10 m marker.
             Dim v = Doc.Editor.GetCurrentView()
             Assert.Equal(New Point2d(50, -7), v.CenterPoint)
             Assert.Equal(60, v.Width, 6)
