@@ -84,7 +84,7 @@ Public Class UC_Corridor
                                 Dim shag As Double = CDbl(tsShag.Text)
 
                                 ' Sized from EndStation alone, e.g. end 1000 and step 50 gives 21.
-                                tsProgr.Maximum = rgn.EndStation \ CLng(tsShag.Text) + 1
+                                tsProgr.Maximum = Math.Max(0, Int(rgn.EndStation / shag)) + 1
                                 tsProgr.Value = 0
 
                                 ' Stations run from startStation in steps of shag, so the end

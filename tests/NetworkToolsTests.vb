@@ -136,6 +136,11 @@ Public Class NetworkToolsTests
             ' Step 50 from each region's start; the width spans the outermost offsets there.
             Assert.Equal({"Road 0 7", "Road 50 8.5", "Road 100 12", "Road 100 12", "Road 150 8", "Ramp 10 6.5", "Ramp 60 8"}, rows)
             Assert.False(CType(Member(uc, "tsProgr"), ToolStripProgressBar).Visible)
+            ' A step of 1.5 lists every station up to each region's end.
+            CType(Member(uc, "tsShag"), ToolStripTextBox).Text = "1.5"
+            tsLoad.DropDownItems.Cast(Of ToolStripItem)().Single(Function(i) i.Text = "Коридор").PerformClick()
+            Assert.DoesNotContain("Ошибка", HostSession.Log.ToString())
+            Assert.Equal("Ramp 59.5 8", rows.Last())
         Finally
             palette.Dispose()
         End Try
