@@ -302,7 +302,7 @@ Module CModul
                 ' Вращение с помощью угла между осью X и "экранной"
                 ' стороной проекции.
                 extMatrix = Matrix3d.Rotation(-curView.ViewTwist,
-                                Vector3d.ZAxis, curView.Target) * extMatrix
+                                curView.ViewDirection, curView.Target) * extMatrix
 
                 ' Выполняемые ниже манипуляции с матрицами «отменяют» два
                 ' «отрицательных» манипуляции матриц, применяемых к точкам

@@ -73,6 +73,7 @@ Public Class CollisionAnalyzer
                 Next
             Next
 
+            alignLine.Dispose()
             tr.Commit()
         End Using
 
@@ -82,7 +83,7 @@ Public Class CollisionAnalyzer
     ''' <summary>
     ''' Samples the centreline (offset 0) every stepMeters. The tolerance lets float drift still
     ''' reach the end station: start 0, end 100, step 25 gives 5 vertices. With step 30 the last
-    ''' vertex is at 90, so the end is missed.
+    ''' step vertex is at 90, and the end station is added as a last vertex.
     ''' </summary>
     Private Shared Function BuildAlignmentPolyline(align As Alignment, stepMeters As Double) As Polyline
         Dim sta = align.StartingStation
@@ -98,6 +99,11 @@ Public Class CollisionAnalyzer
             i += 1
             s += stepMeters
         End While
+        If s - stepMeters < eta - 0.0001 Then
+            Dim x = 0.0, y = 0.0
+            align.PointLocation(eta, 0.0, x, y)
+            pl.AddVertexAt(i, New Point2d(x, y), 0, 0, 0)
+        End If
         Return pl
     End Function
 

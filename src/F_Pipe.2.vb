@@ -146,8 +146,9 @@ Partial Public Class F_Pipe
         Next
 
 
-        ' The saved index is reapplied only when a network had been selected; -1 means none.
-        If X = -1 Then
+        ' The saved index is reapplied only when a network had been selected (-1 means none) and
+        ' the refreshed list still reaches it.
+        If X = -1 OrElse X >= Me.cmbNetwork.Items.Count Then
         Else
             Me.cmbNetwork.SelectedIndex = X
         End If

@@ -169,6 +169,10 @@ Partial Public Class F_Pipe
     End Sub
 
     Private Sub УдалитьСетьToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles УдалитьСетьToolStripMenuItem.Click
+        If cmbNetwork.SelectedIndex = -1 Then
+            MsgBox("Укажите сеть")
+            Exit Sub
+        End If
         Using docLock = Application.DocumentManager.MdiActiveDocument.LockDocument(),
               trans As Transaction = Application.DocumentManager.MdiActiveDocument.Database.TransactionManager.StartTransaction()
             Dim oCivdoc As CivilDocument = CivilApplication.ActiveDocument
@@ -197,6 +201,10 @@ Partial Public Class F_Pipe
     End Sub
 
     Private Sub УдалитьПоверхностьToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles УдалитьПоверхностьToolStripMenuItem.Click
+        If cmbSurfase.SelectedIndex = -1 Then
+            MsgBox("Укажите поверхность")
+            Exit Sub
+        End If
         Using docLock = Application.DocumentManager.MdiActiveDocument.LockDocument(),
               trans As Transaction = Application.DocumentManager.MdiActiveDocument.Database.TransactionManager.StartTransaction()
             Dim oCivdoc As CivilDocument = CivilApplication.ActiveDocument

@@ -163,12 +163,18 @@ Public Class F_Profil
 
                 ' Обработка изменения отметок
                 If numMin.Value <> numMax.Value AndAlso numMax.Value > numMin.Value Then
-                    ' The maximum is written before the minimum.
+                    ' The maximum is written before the minimum. If the current range refuses
+                    ' that order, the minimum is set first and then the maximum, as for stations.
                     Try
                         profileView.ElevationMax = Convert.ToDouble(numMax.Value)
                         profileView.ElevationMin = Convert.ToDouble(numMin.Value)
                     Catch ex As Exception
-                        System.Windows.MessageBox.Show("Не удалось назначить отметки.")
+                        Try
+                            profileView.ElevationMin = Convert.ToDouble(numMin.Value)
+                            profileView.ElevationMax = Convert.ToDouble(numMax.Value)
+                        Catch ex1 As Exception
+                            System.Windows.MessageBox.Show("Не удалось назначить отметки.")
+                        End Try
                     End Try
                 Else
                     System.Windows.MessageBox.Show("Значения не могут быть равны и минимальная отметка должна быть меньше максимальной отметки.")

@@ -53,6 +53,14 @@ Public Class PipeTableTests
             f.tsUpdate.PerformClick()
             Assert.Equal(1, f.cmbNetwork.SelectedIndex)
             Assert.Equal(New Object() {"Т4"}, Col(f.grdPipe, f.colPPrim))
+            ' Once "Сеть 2" is gone from the drawing, the refresh leaves no network chosen.
+            Using tr = dwg.Database.TransactionManager.StartTransaction()
+                tr.GetObject(Id(&H51), OpenMode.ForWrite).Erase()
+                tr.Commit()
+            End Using
+            f.tsUpdate.PerformClick()
+            Assert.Equal({"Сеть 1"}, Items(f.cmbNetwork))
+            Assert.Equal(-1, f.cmbNetwork.SelectedIndex)
         End Using
     End Sub
 
@@ -261,6 +269,12 @@ Public Class PipeTableTests
             End Using
             Assert.True(Id(&H50).IsErased AndAlso Id(&H70).IsErased AndAlso Id(&H60).IsErased)
             Assert.Equal({"Сеть 2"}, Items(f.cmbNetwork))
+            ' With no network or surface chosen, deleting asks for one.
+            Using d As New DialogAnswers("OK", "OK")
+                f.УдалитьСетьToolStripMenuItem.PerformClick()
+                f.УдалитьПоверхностьToolStripMenuItem.PerformClick()
+                Assert.Equal({"Укажите сеть", "Укажите поверхность"}, d.Shown)
+            End Using
 
             f.cmbSurfase.SelectedIndex = 0
             Using New DialogAnswers("No")
