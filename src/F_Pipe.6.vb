@@ -56,10 +56,10 @@ Partial Public Class F_Pipe
                                 128, ic)
 
         ppr = ed.GetPoint(New PromptPointOptions("Вторая исходная точка"))
-        If ppr.Status <> PromptStatus.OK Then Exit Sub
+        If ppr.Status <> PromptStatus.OK Then GoTo 10
         p2F = ppr.Value.TransformBy(m1)
         ppr = ed.GetPoint(New PromptPointOptions("Вторая целевая точка"))
-        If ppr.Status <> PromptStatus.OK Then Exit Sub
+        If ppr.Status <> PromptStatus.OK Then GoTo 10
         p2T = ppr.Value.TransformBy(m1)
 
         Dim l2 As New Line(p2F, p2T)
@@ -67,10 +67,10 @@ Partial Public Class F_Pipe
                                 Autodesk.AutoCAD.GraphicsInterface.TransientDrawingMode.DirectShortTerm, _
                                 128, ic)
         ppr = ed.GetPoint(New PromptPointOptions("Третья исходная точка"))
-        If ppr.Status <> PromptStatus.OK Then Exit Sub
+        If ppr.Status <> PromptStatus.OK Then GoTo 10
         p3F = ppr.Value.TransformBy(m1)
         ppr = ed.GetPoint(New PromptPointOptions("Третья целевая точка"))
-        If ppr.Status <> PromptStatus.OK Then Exit Sub
+        If ppr.Status <> PromptStatus.OK Then GoTo 10
         p3T = ppr.Value.TransformBy(m1)
 
         Dim l3 As New Line(p3F, p3T)
@@ -97,7 +97,7 @@ Partial Public Class F_Pipe
             ' points give a zero axis and no usable alignment.
             m = Matrix3d.AlignCoordinateSystem(p1, v1, v2, v3, pT1, vT1, vT2, vT3)
             Using tr As Transaction = db.TransactionManager.StartTransaction
-                Dim ent As Autodesk.Aec.DatabaseServices.Entity = CType(tr.GetObject(id, OpenMode.ForWrite), Autodesk.Aec.DatabaseServices.Entity)
+                Dim ent As Autodesk.AutoCAD.DatabaseServices.Entity = CType(tr.GetObject(id, OpenMode.ForWrite), Autodesk.AutoCAD.DatabaseServices.Entity)
                 ent.TransformBy(m)
                 tr.Commit()
             End Using
@@ -105,14 +105,12 @@ Partial Public Class F_Pipe
             ed.WriteMessage(ex.Message)
         End Try
 
-        ' The preview lines are erased and disposed only after the transform has been tried,
-        ' whether it succeeded or not.
-        Autodesk.AutoCAD.GraphicsInterface.TransientManager.CurrentTransientManager.EraseTransient(l1, ic)
+        ' The preview lines are erased and disposed after the transform has been tried, whether it
+        ' succeeded or not, and when a later point prompt is cancelled; a line not yet drawn is Nothing.
+10:     Autodesk.AutoCAD.GraphicsInterface.TransientManager.CurrentTransientManager.EraseTransient(l1, ic)
         l1.Dispose()
-        Autodesk.AutoCAD.GraphicsInterface.TransientManager.CurrentTransientManager.EraseTransient(l2, ic)
-        l2.Dispose()
-        Autodesk.AutoCAD.GraphicsInterface.TransientManager.CurrentTransientManager.EraseTransient(l3, ic)
-        l3.Dispose()
+        If l2 IsNot Nothing Then Autodesk.AutoCAD.GraphicsInterface.TransientManager.CurrentTransientManager.EraseTransient(l2, ic) : l2.Dispose()
+        If l3 IsNot Nothing Then Autodesk.AutoCAD.GraphicsInterface.TransientManager.CurrentTransientManager.EraseTransient(l3, ic) : l3.Dispose()
     End Sub
 
     Private Sub tsPLineSegm_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
@@ -130,7 +128,8 @@ Partial Public Class F_Pipe
             Dim p As Polyline = CType(tr.GetObject(per.ObjectId, OpenMode.ForRead), Polyline)
 
             Dim nSegm As Integer = p.NumberOfVertices
-            If p.Closed Then nSegm -= 1
+            ' An open polyline has one segment fewer than vertices; a closed one has as many.
+            If Not p.Closed Then nSegm -= 1
             Dim pio As New PromptIntegerOptions(vbLf & "Введите номер сегмента [1-" & nSegm.ToString & "] :")
             pio.LowerLimit = 1
             pio.UpperLimit = nSegm

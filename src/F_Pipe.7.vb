@@ -25,7 +25,7 @@ Partial Public Class F_Pipe
             Using docLock = Application.DocumentManager.MdiActiveDocument.LockDocument(),
                   trans As Transaction = Application.DocumentManager.MdiActiveDocument.Database.TransactionManager.StartTransaction()
                 ' The last argument opens the manhole even when it sits on a locked layer.
-                Dim K As [Structure] = DirectCast(trans.GetObject(IdPoint, OpenMode.ForWrite, False, True), [Structure])
+                Dim K As [Structure] = DirectCast(trans.GetObject(IdPoint, OpenMode.ForRead, False, True), [Structure])
                 Dim str As String = InputBox("Укажите новое имя '" & K.Description & "'", "Переименовать колодец", K.Description)
                 ' A cancelled or empty input leaves the name as it was. The transaction is still
                 ' committed and the loop asks for the next manhole.
@@ -277,14 +277,13 @@ Partial Public Class F_Pipe
                             St = St & ";"
                         Next
                     End If
-                    ' With append set to False, the file is replaced with all the text built so
-                    ' far.
-                    My.Computer.FileSystem.WriteAllText(My.Computer.FileSystem.SpecialDirectories.MyDocuments & "\CData_Kolodec.vvk", St, False)
-                    MsgBox("Файл сохранён - " & My.Computer.FileSystem.SpecialDirectories.MyDocuments & "\CData_Kolodec.vvk")
                 Catch ex As Exception
                     MsgBox(ex.Message)
                 End Try
             Next
+            ' With append set to False, the file is replaced with all the text built.
+            My.Computer.FileSystem.WriteAllText(My.Computer.FileSystem.SpecialDirectories.MyDocuments & "\CData_Kolodec.vvk", St, False)
+            MsgBox("Файл сохранён - " & My.Computer.FileSystem.SpecialDirectories.MyDocuments & "\CData_Kolodec.vvk")
             trans.Commit()
         End Using
     End Sub
@@ -341,7 +340,8 @@ Partial Public Class F_Pipe
                     ' cell.
                     grdPipe.EndEdit()
                     ' Clipboard lines are split on CRLF and cells on tabs. Pasting starts at the
-                    ' current cell.
+                    ' current cell. A spreadsheet's trailing line break ends the last row.
+                    If start.EndsWith(vbCrLf) Then start = start.Substring(0, start.Length - 2)
                     For Each sRow In start.Split(New String() {vbCrLf}, StringSplitOptions.None)
                         Dim rColumn As Integer = sColumn
                         For Each sCellValue In sRow.Split(vbTab)

@@ -29,7 +29,8 @@ Partial Public Class F_Pipe
                     ' End editing that replaced cell, if any.
                     grdStruct.EndEdit()
                     ' Rows are split on CRLF and cells on tab, the layout GetClipboardContent
-                    ' produces.
+                    ' produces. A spreadsheet's trailing line break ends the last row.
+                    If s.EndsWith(vbCrLf) Then s = s.Substring(0, s.Length - 2)
                     Dim ss() As String = s.Split(New String() {vbCrLf}, StringSplitOptions.None)
                     For Each ss01 As String In ss
                         Dim c As Integer = c0
@@ -39,7 +40,7 @@ Partial Public Class F_Pipe
                             If c >= cMax Then Exit For
                             grdStruct(c, r0).Value = ss1
                             'ПОРЯДОВЫЙ НОМЕР
-                            If grdStruct.CurrentCell.ColumnIndex = colSPrim.Index Then
+                            If c = colSPrim.Index Then
                                 ' The document lock is needed to write to the database from a form
                                 ' event rather than a command.
                                 Using docLock = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.LockDocument(),

@@ -385,6 +385,24 @@ Public Class PipeEditTests
             Assert.Equal("П2", S(2).Description)
             Assert.Equal("П3", S(3).Description)
             Assert.Equal("П3", Cell(g, f.colSPrim, 2))
+            ' Spreadsheet text ends in a line break, which pastes nothing; a block that starts left
+            ' of the description column still writes the description.
+            Dim paste = Sub(text As String, col As DataGridViewColumn, row As Integer)
+                            Clipboard.SetText(text)
+                            g.CurrentCell = g(col.Index, row)
+                            GetType(F_Pipe).GetMethod("grdStruct_KeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, {g, New KeyEventArgs(Keys.Control Or Keys.V)})
+                        End Sub
+            Dim name1 = Cell(g, f.colSName, 1), last = S(4).Description
+            paste("Н1" & vbTab & vbTab & "А1" & vbCrLf, f.colSName, 0)
+            paste("Н3" & vbCrLf, f.colSPrim, 2)
+            Assert.Equal({"А1", "П2", "Н3", last}, {S(1).Description, S(2).Description, S(3).Description, S(4).Description})
+            Assert.Equal(name1, Cell(g, f.colSName, 1))
+            ' The pipe grid's paste takes the line break the same way.
+            Dim gp = f.grdPipe, next1 = Cell(gp, f.colPName, 1)
+            Clipboard.SetText("Т1" & vbCrLf)
+            gp.CurrentCell = gp(f.colPName.Index, 0)
+            GetType(F_Pipe).GetMethod("grdPipe_KeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, {gp, New KeyEventArgs(Keys.Control Or Keys.V)})
+            Assert.Equal({"Т1", next1}, {Cell(gp, f.colPName, 0), Cell(gp, f.colPName, 1)})
         End Using
     End Sub
 

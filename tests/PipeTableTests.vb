@@ -297,8 +297,8 @@ Public Class PipeTableTests
         Try
             Using f = OpenForm(0), d As New DialogAnswers()
                 f.ОтправитьВВыборкуЖбЭлементовToolStripMenuItem.PerformClick()
-                ' К1, К12, К2 (no pipes: its error), К3 (style Угол: left out, the file is written again), Д7 (no pipes).
-                Assert.Equal({True, True, False, True, False}, d.Shown.Select(Function(m) m = "Файл сохранён - " & file))
+                ' К1, К12, К2 (no pipes: its error), К3 (style Угол: left out), Д7 (no pipes); then the file, once.
+                Assert.Equal({False, False, True}, d.Shown.Select(Function(m) m = "Файл сохранён - " & file))
             End Using
             Dim tail = "9 баллов;False;;;;;;;;1000;;;;;;;;;;;;;;"
             Assert.Equal("К1;;;;;;200;2220;" & tail & vbCrLf & "К12;;200;;;;300;3200;" & tail, IO.File.ReadAllText(file))
