@@ -289,8 +289,8 @@ Partial Public Class F_Pipe
                         P = tr.GetObject(grdPipe(colPIds.Index, grdPipe.SelectedRows(i).Index).Value, OpenMode.ForWrite)
                         P.StartPoint = New Point3d(P.StartPoint.X, P.StartPoint.Y, St_Point)
                         P.EndPoint = New Point3d(P.EndPoint.X, P.EndPoint.Y, En_Point)
-                    Catch
-
+                    Catch ex As Exception
+                        MsgBox(ex.Message)
                     End Try
                 Next
                 tr.Commit()

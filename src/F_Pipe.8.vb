@@ -315,12 +315,12 @@ Partial Public Class F_Pipe
                     structure_m.UpgradeOpen()
                     structure_m.Description = vl
                     structure_m.DowngradeOpen()
+                    ' The counter advances only when a structure was renamed.
+                    txtNum.Text = CStr(CDbl(txtNum.Text) + 1)
                 Catch ex As Exception
                     MsgBox(ex.Message)
                 End Try
                 tr.Commit()
-
-                txtNum.Text = CStr(CDbl(txtNum.Text) + 1)
 
             End Using
         End If

@@ -95,16 +95,16 @@ Public Class F_Vybor
                         ' Opens structures on locked layers too; erased ones are not opened.
                         Dim oStructure As [Structure] = TryCast(tr.GetObject(structids(counter), OpenMode.ForRead, False, True), [Structure])
                         ' styles holds the checked style names, one per line. A structure passes
-                        ' when its style name occurs in that text.
-                        If styles.Contains(oStructure.StyleName) Then
+                        ' when its style name is one of those lines.
+                        If (vbNewLine & styles).Contains(vbNewLine & oStructure.StyleName & vbNewLine) Then
                             ' Column 0 takes Rows.Count before the add. The placeholder is
                             ' counted, so numbering starts at 1. Cells 4 to 13 start empty, and 14
                             ' to 17 take the current settings.
                             grdData.Rows.Add(grdData.Rows.Count, oStructure.Name, oStructure.Description, oStructure.ConnectedPipesCount, "", "", "", "", "", "", "", "", "", "", cmbS.Text, cmbTip.Text, cmbN.Text, cmbRL.Text)
-                            For cpc As Integer = 0 To oStructure.ConnectedPipesCount - 1
+                            For cpc As Integer = 0 To Math.Min(oStructure.ConnectedPipesCount, 5) - 1
                                 ' Rows.Count - 2 is the row just added, because the last row is
-                                ' the placeholder. Cells 4 to 8 hold pipes 1 to 5, and the wall
-                                ' thickness is converted from metres to mm.
+                                ' the placeholder. Cells 4 to 8 hold pipes 1 to 5 (further pipes
+                                ' have no cell), and the wall thickness is converted from metres to mm.
                                 grdData.Rows(grdData.Rows.Count - 2).Cells(4 + cpc).Value = PipeDiametr(oStructure.ConnectedPipe(cpc)) & "x" & oStructure.PipeWallThickness(cpc) * 1000
                             Next
                             Try
@@ -187,12 +187,15 @@ Public Class F_Vybor
             ' Rotating 180 degrees about the cell's right edge makes the vertical text read bottom
             ' to top. The drawing rectangle still covers the cell.
             e.Graphics.RotateTransform(180)
-            e.Graphics.DrawString(grdData.Columns(e.ColumnIndex).HeaderText, New Font(Font.Name, Font.Size + 1, FontStyle.Regular), Brushes.Blue, New Rectangle(0, 0, e.CellBounds.Width,
+            Dim headerFont As New Font(Font.Name, Font.Size + 1, FontStyle.Regular)
+            e.Graphics.DrawString(grdData.Columns(e.ColumnIndex).HeaderText, headerFont, Brushes.Blue, New Rectangle(0, 0, e.CellBounds.Width,
                                                                                                                                                             e.CellBounds.Height), drawFormat)
+            headerFont.Dispose()
             e.Graphics.EndContainer(state)
             ' Stops the grid from drawing its own horizontal header text over this one.
             e.Handled = True
         End If
+        drawFormat.Dispose()
     End Sub
     Private Sub tsSort_Click(sender As Object, e As EventArgs) Handles tsSort.Click
         Dim maxlen As Integer = 0

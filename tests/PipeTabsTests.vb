@@ -175,14 +175,14 @@ Public Class PipeTabsTests
         Assert.Equal("0", f.txtKolNumb.Text)
 
         ' A pipe's part in the profile view is not a structure: the message shows, the counter
-        ' still advances.
+        ' stays.
         HostSession.Feed("62")
         Using d As New DialogAnswers("OK")
             f.btnUgolRename.PerformClick()
             Assert.Single(d.Shown)
         End Using
         Assert.Equal("Т1", CType(Id(&H40).GetObject(OpenMode.ForRead), Pipe).Description)
-        Assert.Equal("2", f.txtUgolNumb.Text)
+        Assert.Equal("1", f.txtUgolNumb.Text)
         f.Close()
     End Sub
 
