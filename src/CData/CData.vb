@@ -44,9 +44,8 @@ Public Class MyPlugin
             Else
                 Autodesk.AutoCAD.ApplicationServices.Core.Application.ShowAlertDialog("CData: Лицензия не активна. Ваш ID в командной строке.")
             End If
-        Catch ex As Autodesk.AutoCAD.Runtime.Exception
-            ' Only AutoCAD runtime exceptions are caught here. Any other exception type escapes
-            ' this handler.
+        Catch ex As System.Exception
+            ' Any failure is shown here, so no exception escapes the Idle handler.
             System.Windows.Forms.MessageBox.Show("Ошибка инициализации: " & ex.Message)
         End Try
     End Sub
@@ -269,8 +268,8 @@ Public Class RibbonCommandHandler
             Dim button As RibbonButton = TryCast(parameter, RibbonButton)
             ' The trailing space acts as Enter so the command runs. The arguments activate the
             ' document, do not wrap up an inactive document, and echo the command. The string runs
-            ' after this handler returns.
-            Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.SendStringToExecute(button.CommandParameter & " ", True, False, True)
+            ' after this handler returns. With no drawing open there is nothing to run it in.
+            Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument?.SendStringToExecute(button.CommandParameter & " ", True, False, True)
 
 
         End If

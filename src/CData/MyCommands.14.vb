@@ -138,6 +138,8 @@ Partial Public Class MyCommands
 
                 If (region1 Is Nothing Or region2 Is Nothing) Then
                     ed.WriteMessage(vbLf & "Не удалось создать регионы для одной из групп.")
+                    If region1 IsNot Nothing Then region1.Dispose()
+                    If region2 IsNot Nothing Then region2.Dispose()
                     Return
                 End If
 

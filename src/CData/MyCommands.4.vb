@@ -32,21 +32,21 @@ Partial Public Class MyCommands
                 ' Passing True for openErased lets an erased polyline still be opened rather than
                 ' throwing.
                 Gv = acTrans.GetObject(id, OpenMode.ForWrite, False, True)
+
+                ' InputBox returns an empty string on Cancel. That fails IsNumeric, so no marks are
+                ' drawn. The polyline stays open in this transaction while its vertices are read.
+                Dim rad = InputBox("Укажите радиус окружности", "Пометить вершины полилинии", "")
+                If IsNumeric(rad) Then
+                    Dim Pkt As Point3d
+                    ' Each vertex point, including the first of a closed polyline, is passed once with
+                    ' the entered radius to adCircle.
+                    For i = 0 To Gv.NumberOfVertices - 1
+                        Pkt = Gv.GetPoint3dAt(i)
+                        adCircle(Pkt, rad)
+                    Next i
+                End If
                 acTrans.Commit()
             End Using
-
-            ' InputBox returns an empty string on Cancel. That fails IsNumeric, so no marks are
-            ' drawn.
-            Dim rad = InputBox("Укажите радиус окружности", "Пометить вершины полилинии", "")
-            If IsNumeric(rad) Then
-                Dim Pkt As Point3d
-                ' Each vertex point, including the first of a closed polyline, is passed once with
-                ' the entered radius to adCircle.
-                For i = 0 To Gv.NumberOfVertices - 1
-                    Pkt = Gv.GetPoint3dAt(i)
-                    adCircle(Pkt, rad)
-                Next i
-            End If
         Else
             System.Windows.MessageBox.Show("Приятно что знаете команды, но активировать прийдётся.", vbOKOnly + vbInformation)
         End If
@@ -70,7 +70,7 @@ Partial Public Class MyCommands
 
             Using docLock = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.LockDocument(),
                   acTrans As Transaction = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.Database.TransactionManager.StartTransaction()
-                Dim pst As [Structure] = acTrans.GetObject(id, OpenMode.ForWrite, False, True)
+                Dim pst As [Structure] = acTrans.GetObject(id, OpenMode.ForRead, False, True)
                 ' The current description is shown in the prompt and also offered as the default
                 ' text. An empty answer, which includes Cancel, leaves it unchanged.
                 Dim S = InputBox("Укажите новое имя '" & pst.Description & "'", "Переименовать колодец", pst.Description)
@@ -202,8 +202,8 @@ Partial Public Class MyCommands
                     Dim endElev As Double = pipeObj.EndPoint.Z
                     editForm.TxtStartInv.Text = startElev.ToString("F3")
                     editForm.TxtEndInv.Text = endElev.ToString("F3")
-                    ' Заголовок окна: Dвн, Dнар и толщина стенки (разница диаметров, округлённая до целого мм)
-                    editForm.Text = " Dвн=" & CStr(pipeObj.InnerDiameterOrWidth * 1000) & " Dнар=" & CStr(pipeObj.OuterDiameterOrWidth * 1000) & " t=" & CStr(Math.Abs(Math.Round((pipeObj.InnerDiameterOrWidth - pipeObj.OuterDiameterOrWidth) * 1000)))
+                    ' Заголовок окна: Dвн, Dнар и толщина стенки (половина разницы диаметров, округлённая до целого мм)
+                    editForm.Text = " Dвн=" & CStr(pipeObj.InnerDiameterOrWidth * 1000) & " Dнар=" & CStr(pipeObj.OuterDiameterOrWidth * 1000) & " t=" & CStr(Math.Abs(Math.Round((pipeObj.InnerDiameterOrWidth - pipeObj.OuterDiameterOrWidth) * 1000 / 2)))
                     ' All size limits are set to the same 470 by 100, so the dialog cannot be
                     ' resized.
                     editForm.ClientSize = New System.Drawing.Size(470, 100)

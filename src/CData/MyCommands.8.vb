@@ -11,8 +11,8 @@ Partial Public Class MyCommands
         ' Начало основного кода после проверки активности
         If MyPlugin.IsAuthorized Then
             Dim acEdi As Editor = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.Editor
-            Dim opt As PromptEntityOptions = New PromptEntityOptions("\nSelect an Alignment Object: ")
-            opt.SetRejectMessage("\nOnly Alignment Object is allowed")
+            Dim opt As PromptEntityOptions = New PromptEntityOptions(vbLf & "Select an Alignment Object: ")
+            opt.SetRejectMessage(vbLf & "Only Alignment Object is allowed")
             opt.AddAllowedClass(GetType(Alignment), True)
             Dim res As PromptEntityResult = acEdi.GetEntity(opt)
             If res.Status <> PromptStatus.OK Then Exit Sub
@@ -35,7 +35,7 @@ Partial Public Class MyCommands
                     Dim objProfileIdFromSurface As ObjectId = Profile.CreateFromSurface("Profile_Created_using_API", id, ProfileSurfaceId, ProfileLayerId, profStyleId, profListLableSetStyleId)
                     acTrans.Commit()
                 Catch ex As System.Exception
-                    acEdi.WriteMessage("/n Exception message :" + ex.Message)
+                    acEdi.WriteMessage(vbLf & " Exception message :" + ex.Message)
                 End Try
 
             End Using
