@@ -1,6 +1,7 @@
 ' Issue 10: alignment split commands. The drawing (data/alignsplit.drawing): alignment #30 of two
 ' lines (0,0)-(200,0)-(200,150); structures #40 at (50,3), #41 at (203,80), #42 at (199.5,0.5)
-' (0.7 from the node at station 200); circle #43.
+' (0.7 from the node at station 200), #44 at (-30,-30) before the start; circle #43; alignment #31:
+' a line, then a quarter arc.
 Imports Autodesk.AutoCAD.DatabaseServices
 Imports Autodesk.Civil.DatabaseServices
 
@@ -62,11 +63,15 @@ Public Class AlignmentSplitTests
             Run("SPLITALIGN", "30", "50,10", "60,20")
             Run("SPLITALIGN", "30", "195,-5", "205,5")
             Run("SPLITALIGN", "30", "10,0", "50,0")
+            ' Across #31's arc: the arc is not replaced by lines.
+            Run("SPLITALIGN", "31", "160,340", "180,320")
         Finally
             CData.CData.MyPlugin.IsAuthorized = False
         End Try
-        Assert.Equal(3, HostSession.Log.ToString().Split({"Разрез не выполнен."}, StringSplitOptions.None).Length - 1)
+        Assert.Equal(4, HostSession.Log.ToString().Split({"Разрез не выполнен."}, StringSplitOptions.None).Length - 1)
         Assert.Equal("0,0 200,0 200,150", Nodes())
+        Dim arcAlign = CType(dwg.GetObjectId(False, New Handle(&H31), 0).GetObject(OpenMode.ForRead), Alignment)
+        Assert.Equal({"Line", "Arc"}, arcAlign.Entities.Cast(Of AlignmentEntity)().Select(Function(g) g.EntityType.ToString()))
     End Sub
 
     <Fact>
@@ -104,9 +109,10 @@ Public Class AlignmentSplitTests
 
     <Fact>
     Public Sub SplitByStructCutsAtProjectedStructuresAndSkipsNearNodes()
-        Run("SPLIT_BY_STRUCT", "30", "40 41 42 43")
+        Run("SPLIT_BY_STRUCT", "30", "40 41 42 43 44")
         Dim log = HostSession.Log.ToString()
         Assert.Contains("Колодец Колодец 3 пропущен: узел уже есть в радиусе 1м.", log)
+        Assert.Contains("Колодец Колодец 4 пропущен: вне трассы.", log)
         Assert.Contains("Обработка завершена. Добавлено узлов: 2", log)
         Assert.Equal("0,0 50,0 200,0 200,80 200,150", Nodes())
     End Sub

@@ -261,8 +261,13 @@ Namespace CData
                         Dim off As Double = 0
                         ' The structure is projected onto the axis. PointLocation with offset 0
                         ' then gives the foot point on the centerline, which becomes the split
-                        ' point.
-                        align.StationOffset(wpt.X, wpt.Y, sta, off)
+                        ' point. A structure beyond either end of the alignment is skipped.
+                        Try
+                            align.StationOffset(wpt.X, wpt.Y, sta, off)
+                        Catch ex As System.Exception
+                            ed.WriteMessage(vbLf & $"Колодец {st.Name} пропущен: вне трассы.")
+                            Continue For
+                        End Try
 
                         ' ------------------------------------------------------------
                         ' 5. Находим точку на оси для этой станции (PointLocation)
@@ -490,6 +495,9 @@ Namespace CData
                     If segObj Is Nothing Then
                         Return False
                     End If
+                    ' Only a straight segment is cut into two fixed lines. An arc or a spiral would
+                    ' lose its shape, so the alignment is left as it was.
+                    If Not TypeOf segObj Is AlignmentLine Then Return False
 
                     ' --- читаем StartPoint/EndPoint
                     Dim tItem As Type = segObj.GetType()
@@ -500,8 +508,8 @@ Namespace CData
                         Return False
                     End If
 
-                    ' Only the segment's end points are kept. The segment is rebuilt as two
-                    ' straight fixed lines whatever its original type.
+                    ' Only the segment's end points are kept. The line is rebuilt as two straight
+                    ' fixed lines.
                     Dim segStartPt As Object = spProp.GetValue(segObj, Nothing)
                     Dim segEndPt As Object = epProp.GetValue(segObj, Nothing)
 
