@@ -763,8 +763,10 @@ Public Class F_Align
             Dim Res As PromptEntityResult = edify.GetEntity(Opts)
 
             If Res.Status = PromptStatus.OK Then
-                ' The surface stays open in this transaction while the points are added.
-                Using Trx As Transaction = docs.TransactionManager.StartTransaction
+                ' The surface stays open in this transaction while the points are added, with the
+                ' document locked for the points' nested transactions.
+                Using docLock = docs.LockDocument(),
+                      Trx As Transaction = docs.TransactionManager.StartTransaction
                     Try
                         SelSur = TryCast(Trx.GetObject(Res.ObjectId, OpenMode.ForRead), TinSurface)
                     Catch ex As Autodesk.AutoCAD.Runtime.Exception
