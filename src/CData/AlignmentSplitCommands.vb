@@ -370,7 +370,7 @@ Namespace CData
                                       ' Reflection writes ByRef results back into the argument
                                       ' array, so X and Y are read from args0 after Invoke rather
                                       ' than from the locals.
-                                      Dim args0 As Object() = {CObj(st1), CObj(0.0), CObj(x), CObj(y)}
+                                      Dim args0 As Object() = {st1, 0.0, x, y}
                                       method0.Invoke(align, args0)
                                       x = CDbl(args0(2))
                                       y = CDbl(args0(3))

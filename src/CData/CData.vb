@@ -161,8 +161,7 @@ Public Class MyPlugin
         newBtn.CommandParameter = cmd
         newBtn.CommandHandler = New RibbonCommandHandler()
         ' Icons are loaded from the Icon folder beside the assembly. A missing file makes the
-        ' Bitmap constructor throw ArgumentException, which the catch in OnAppReady does not
-        ' handle.
+        ' Bitmap constructor throw ArgumentException, which the catch in OnAppReady reports.
         newBtn.LargeImage = BitmapToImage(New Bitmap(My.Application.Info.DirectoryPath & "\Icon\" & iconFileName))
         newBtn.ShowImage = True
         newBtn.ShowText = True

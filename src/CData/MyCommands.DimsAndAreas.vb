@@ -31,7 +31,7 @@ Partial Public Class MyCommands
 
             Dim firstPoint As Point3d = p1.Value
             Dim secondPoint As Point3d = p2.Value
-            Dim tripPoint As Point3d = p3.Value
+            Dim thirdPoint As Point3d = p3.Value
 
             Using tr As Transaction = db.TransactionManager.StartTransaction()
                 Dim bt As BlockTable = tr.GetObject(db.BlockTableId, OpenMode.ForRead)
@@ -43,7 +43,7 @@ Partial Public Class MyCommands
                 tr.AddNewlyCreatedDBObject(dimension1, True)
 
                 ' Создаем второй размер между второй и третьей точками
-                Dim dimension2 As New AlignedDimension(secondPoint, tripPoint, MidPoint(secondPoint, tripPoint), "", db.Dimstyle)
+                Dim dimension2 As New AlignedDimension(secondPoint, thirdPoint, MidPoint(secondPoint, thirdPoint), "", db.Dimstyle)
                 btr.AppendEntity(dimension2)
                 tr.AddNewlyCreatedDBObject(dimension2, True)
 
@@ -93,26 +93,26 @@ Partial Public Class MyCommands
                 '
                 ' 3. Преобразуем выбранные полилинии в регионы
                 '
-                Dim curves2 = New DBObjectCollection()
+                Dim curves1 = New DBObjectCollection()
                 For Each objId As ObjectId In sel1.Value.GetObjectIds()
                     Dim pl As Entity = tr.GetObject(objId, OpenMode.ForRead)
                     ' Objects that are not curves are skipped without a message. Open curves are
                     ' skipped with a message.
                     If TypeOf pl Is Curve Then ' Проверка, является ли объект Curve (полилиния/кривая)
                         If IsClosedCurve(pl) Then
-                            curves2.Add(pl)
+                            curves1.Add(pl)
                         Else
                             ed.WriteMessage(vbLf & "Одна из выбранных в A полилиний не замкнута. Пропускаю.")
                         End If
                     End If
                 Next
 
-                Dim curves4 = New DBObjectCollection()
+                Dim curves2 = New DBObjectCollection()
                 For Each objId As ObjectId In sel2.Value.GetObjectIds()
                     Dim pl As Entity = tr.GetObject(objId, OpenMode.ForRead)
                     If TypeOf pl Is Curve Then ' Проверка, является ли объект Curve (полилиния/кривая)
                         If IsClosedCurve(pl) Then
-                            curves4.Add(pl)
+                            curves2.Add(pl)
                         Else
                             ed.WriteMessage(vbLf & "Одна из выбранных в B полилиний не замкнута. Пропускаю.")
                         End If
@@ -121,20 +121,20 @@ Partial Public Class MyCommands
 
 
                 ' Each group needs at least one closed curve, or no region could be built.
-                If curves2.Count = 0 Or curves4.Count = 0 Then
+                If curves1.Count = 0 Or curves2.Count = 0 Then
                     ed.WriteMessage(vbLf & "Нет замкнутых полилиний в одной из групп. Прервано.")
                     Return
                 End If
                 ' CreateFromCurves gives one region per closed loop. MergeRegions then unites each
                 ' group into a single region.
+                Dim regs1 = Region.CreateFromCurves(curves1)
                 Dim regs2 = Region.CreateFromCurves(curves2)
-                Dim regs4 = Region.CreateFromCurves(curves4)
 
                 ' Объединяем все регионы группы 1 в один (Union)
-                Dim region1 = MergeRegions(regs2)
+                Dim region1 = MergeRegions(regs1)
 
                 ' Объединяем все регионы группы 2 в один (Union)
-                Dim region2 = MergeRegions(regs4)
+                Dim region2 = MergeRegions(regs2)
 
                 If (region1 Is Nothing Or region2 Is Nothing) Then
                     ed.WriteMessage(vbLf & "Не удалось создать регионы для одной из групп.")

@@ -31,12 +31,12 @@ Partial Public Class MyCommands
                     Dim firstPipeEndPoint As Point3d = selectedPipe.EndPoint
 
                     ' Выбираем вторую трубу
-                    Dim seondpipeOptions As New PromptEntityOptions(vbLf & "Выберите редактируемую трубу:")
-                    seondpipeOptions.SetRejectMessage(vbLf & "Выберите редактируемую трубу.")
-                    seondpipeOptions.AddAllowedClass(GetType(Autodesk.Civil.DatabaseServices.Pipe), True)
-                    Dim seconpipeEntityResult As PromptEntityResult = ed.GetEntity(seondpipeOptions)
-                    If seconpipeEntityResult.Status = PromptStatus.OK Then
-                        Dim secondPipe As Autodesk.Civil.DatabaseServices.Pipe = TryCast(tr.GetObject(seconpipeEntityResult.ObjectId, OpenMode.ForRead), Autodesk.Civil.DatabaseServices.Pipe)
+                    Dim secondPipeOptions As New PromptEntityOptions(vbLf & "Выберите редактируемую трубу:")
+                    secondPipeOptions.SetRejectMessage(vbLf & "Выберите редактируемую трубу.")
+                    secondPipeOptions.AddAllowedClass(GetType(Autodesk.Civil.DatabaseServices.Pipe), True)
+                    Dim secondPipeEntityResult As PromptEntityResult = ed.GetEntity(secondPipeOptions)
+                    If secondPipeEntityResult.Status = PromptStatus.OK Then
+                        Dim secondPipe As Autodesk.Civil.DatabaseServices.Pipe = TryCast(tr.GetObject(secondPipeEntityResult.ObjectId, OpenMode.ForRead), Autodesk.Civil.DatabaseServices.Pipe)
 
                         ' Находим координаты начальной и конечной точек второй трубы
                         Dim secondPipeStartPoint As Point3d = secondPipe.StartPoint

@@ -14,7 +14,6 @@ Partial Public Class MyCommands
     Public Sub PMArk()
         ' Начало основного кода после проверки активности
         If MyPlugin.IsAuthorized Then
-            Dim doc As Document = Core.Application.DocumentManager.MdiActiveDocument
             Dim ed As Editor = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.Editor
             Dim opt As New PromptEntityOptions(vbLf & "Выберите полилинию")
             opt.SetRejectMessage(vbLf & "Должна быть полилиния")
@@ -26,12 +25,12 @@ Partial Public Class MyCommands
             ' always a Polyline.
             Dim id As ObjectId = res.ObjectId 'Get the selection
 
-            Dim Gv As Polyline
+            Dim pline As Polyline
             Using docLock = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.LockDocument(),
                   acTrans As Transaction = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.Database.TransactionManager.StartTransaction()
                 ' Passing True for openErased lets an erased polyline still be opened rather than
                 ' throwing.
-                Gv = acTrans.GetObject(id, OpenMode.ForWrite, False, True)
+                pline = acTrans.GetObject(id, OpenMode.ForWrite, False, True)
 
                 ' InputBox returns an empty string on Cancel. That fails IsNumeric, so no marks are
                 ' drawn. The polyline stays open in this transaction while its vertices are read.
@@ -40,8 +39,8 @@ Partial Public Class MyCommands
                     Dim Pkt As Point3d
                     ' Each vertex point, including the first of a closed polyline, is passed once with
                     ' the entered radius to adCircle.
-                    For i = 0 To Gv.NumberOfVertices - 1
-                        Pkt = Gv.GetPoint3dAt(i)
+                    For i = 0 To pline.NumberOfVertices - 1
+                        Pkt = pline.GetPoint3dAt(i)
                         adCircle(Pkt, rad)
                     Next i
                 End If
@@ -100,7 +99,6 @@ Partial Public Class MyCommands
             Dim res As PromptEntityResult = ed.GetEntity(opt)
             If res.Status <> PromptStatus.OK Then Exit Sub 'User cancelled selection, so do nothing
 
-            Dim db As Database = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.Database
             Using docLock = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.LockDocument(),
                   acTrans As Transaction = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.Database.TransactionManager.StartTransaction()
                 Dim pvPart As ProfileViewPart = acTrans.GetObject(res.ObjectId, OpenMode.ForRead)
@@ -219,10 +217,8 @@ Partial Public Class MyCommands
                     Else
                         Try
                             Dim surf As Autodesk.Civil.DatabaseServices.Surface = tr.GetObject(surfaceId, OpenMode.ForRead)
-                            Dim startPt2d As New Point2d(pipeObj.StartPoint.X, pipeObj.StartPoint.Y)
-                            Dim endPt2d As New Point2d(pipeObj.EndPoint.X, pipeObj.EndPoint.Y)
-                            Dim surfElevStart As Double = surf.FindElevationAtXY(startPt2d.X, startPt2d.Y)
-                            Dim surfElevEnd As Double = surf.FindElevationAtXY(endPt2d.X, endPt2d.Y)
+                            Dim surfElevStart As Double = surf.FindElevationAtXY(pipeObj.StartPoint.X, pipeObj.StartPoint.Y)
+                            Dim surfElevEnd As Double = surf.FindElevationAtXY(pipeObj.EndPoint.X, pipeObj.EndPoint.Y)
 
                             ' Depth is the surface elevation minus the invert Z at the same end.
                             ' Surface 152.300 over invert 150.000 shows 2.300. The raw surface

@@ -45,7 +45,6 @@ Partial Public Class MyCommands
             ' The filtered parts become the pickfirst selection, in their original selection
             ' order.
             ed.SetImpliedSelection(Sel)
-            Sel = Nothing
         Else
             System.Windows.MessageBox.Show("Приятно что знаете команды, но активировать прийдётся.", vbOKOnly + vbInformation)
         End If

@@ -17,7 +17,6 @@ Partial Public Class MyCommands
             Dim res As PromptEntityResult = acEdi.GetEntity(opt)
             If res.Status <> PromptStatus.OK Then Exit Sub
             Dim id As ObjectId = res.ObjectId
-            Dim db As Database = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.Database
             Dim objCivDoc As CivilDocument = CivilApplication.ActiveDocument
 
             Using acTrans As Transaction = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.Database.TransactionManager.StartTransaction()
@@ -32,7 +31,7 @@ Partial Public Class MyCommands
                     Dim profListLableSetStyleId As ObjectId = objCivDoc.Styles.LabelSetStyles.ProfileLabelSetStyles(0)
                     ' The profile gets a fixed name and the alignment's own layer. It is created
                     ' only if no earlier line in the Try throws.
-                    Dim objProfileIdFromSurface As ObjectId = Profile.CreateFromSurface("Profile_Created_using_API", id, ProfileSurfaceId, ProfileLayerId, profStyleId, profListLableSetStyleId)
+                    Profile.CreateFromSurface("Profile_Created_using_API", id, ProfileSurfaceId, ProfileLayerId, profStyleId, profListLableSetStyleId)
                     acTrans.Commit()
                 Catch ex As System.Exception
                     acEdi.WriteMessage(vbLf & " Exception message :" + ex.Message)
