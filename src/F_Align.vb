@@ -16,7 +16,7 @@ Public Class F_Align
     ''' <summary>
     ''' Number of decimal places used by the FormatNumber calls; kept in step with txtFormat.
     ''' </summary>
-    Dim form As Integer = 2
+    Dim decimals As Integer = 2
     Dim errColor As Color = Color.LightCoral
     Dim pointGroupIds As ObjectId()
     ''' <summary>
@@ -64,7 +64,7 @@ Public Class F_Align
         '==================================================
         'Заполнение таблицы количества выходов
         '==================================================
-        txtFormat.Text = form
+        txtFormat.Text = decimals
         '-----------Удаление сортировки
         Dim i As Integer
         ' Header clicks would reorder rows. The angle loop and the numbering both rely on station
@@ -164,11 +164,11 @@ Public Class F_Align
                         grdLine.Item(colAMetkaG.Index, ind).Value = existingLine.CurveGroupSubEntityIndex
                         ' The last argument turns off digit grouping. Coordinates and lengths then
                         ' stay plain numeric text that later arithmetic and CDbl can read back.
-                        grdLine.Item(colALenght.Index, ind).Value = FormatNumber(existingLine.Length, form, , , 0)
-                        grdLine.Item(colASX.Index, ind).Value = FormatNumber(start.Coordinate(0), form, , , 0)
-                        grdLine.Item(colASY.Index, ind).Value = FormatNumber(start.Coordinate(1), form, , , 0)
-                        grdLine.Item(colAEX.Index, ind).Value = FormatNumber(final.Coordinate(0), form, , , 0)
-                        grdLine.Item(colAEY.Index, ind).Value = FormatNumber(final.Coordinate(1), form, , , 0)
+                        grdLine.Item(colALenght.Index, ind).Value = FormatNumber(existingLine.Length, decimals, , , TriState.False)
+                        grdLine.Item(colASX.Index, ind).Value = FormatNumber(start.Coordinate(0), decimals, , , TriState.False)
+                        grdLine.Item(colASY.Index, ind).Value = FormatNumber(start.Coordinate(1), decimals, , , TriState.False)
+                        grdLine.Item(colAEX.Index, ind).Value = FormatNumber(final.Coordinate(0), decimals, , , TriState.False)
+                        grdLine.Item(colAEY.Index, ind).Value = FormatNumber(final.Coordinate(1), decimals, , , TriState.False)
                         ' The station is stored as a number so the column format and the sort work
                         ' on it. With the format ПК##0+#0.00, station 1234.5 shows as ПК12+34.50
                         ' and 56.7 as ПК0+56.70.
@@ -176,12 +176,12 @@ Public Class F_Align
                         If grdPoint.Rows.Count > 0 Then
                             colShurf.Visible = True
                             colLightShurf.Visible = True
-                            Dim ZZ As Func(Of Point2d, Point2d, Double) = Function(p1, p2) Math.Sqrt((p1.X - p2.X) ^ 2 + (p1.Y - p2.Y) ^ 2)
-                            Dim First_PointLine As Point2d = AllPoint.OrderBy(Function(pt) ZZ(New Point2d(start.X, start.Y), pt)).First()
+                            Dim distance As Func(Of Point2d, Point2d, Double) = Function(p1, p2) Math.Sqrt((p1.X - p2.X) ^ 2 + (p1.Y - p2.Y) ^ 2)
+                            Dim nearestPoint As Point2d = AllPoint.OrderBy(Function(pt) distance(New Point2d(start.X, start.Y), pt)).First()
                             ' Column 2 of grdPoint holds the point description, which serves as
                             ' the pit name.
-                            grdLine.Item(colShurf.Index, ind).Value = grdPoint.Rows(Array.IndexOf(AllPoint, First_PointLine)).Cells(2).Value
-                            grdLine.Item(colLightShurf.Index, ind).Value = ZZ(First_PointLine, New Point2d(start.X, start.Y))
+                            grdLine.Item(colShurf.Index, ind).Value = grdPoint.Rows(Array.IndexOf(AllPoint, nearestPoint)).Cells(2).Value
+                            grdLine.Item(colLightShurf.Index, ind).Value = distance(nearestPoint, New Point2d(start.X, start.Y))
                         Else
                             colShurf.Visible = False
                             colLightShurf.Visible = False
@@ -194,7 +194,7 @@ Public Class F_Align
                                 ' of decimals, so the match tolerance follows that setting. With 2
                                 ' decimals, 100.004 and 100.001 both read 100.00 and match. The
                                 ' first matching point wins.
-                                If FormatNumber(acCogoPoint.Easting, form) = FormatNumber(start.Coordinate(0), form) AndAlso FormatNumber(acCogoPoint.Northing, form) = FormatNumber(start.Coordinate(1), form) Then
+                                If FormatNumber(acCogoPoint.Easting, decimals) = FormatNumber(start.Coordinate(0), decimals) AndAlso FormatNumber(acCogoPoint.Northing, decimals) = FormatNumber(start.Coordinate(1), decimals) Then
                                     grdLine.Item(colAPoint.Index, ind).Value = True
                                     grdLine.Item(colAIDP.Index, ind).Value = acCogoPoint.ObjectId
                                     grdLine.Item(colPName.Index, ind).Value = acCogoPoint.PointNumber
@@ -248,7 +248,7 @@ Public Class F_Align
         ' becomes 0. Setting Text raises this event once more, and then the value passes. The new
         ' precision shows on the next reload.
         If Not IsNumeric(txtFormat.Text) Then txtFormat.Text = Val(txtFormat.Text)
-        form = CInt(txtFormat.Text)
+        decimals = CInt(txtFormat.Text)
     End Sub
 
     Private Sub tsAddPoint_Click(sender As Object, e As EventArgs) Handles tsAddPoint.Click
@@ -291,20 +291,19 @@ Public Class F_Align
             ' Writing to the drawing from a form event needs the document locked.
             Using docLock = Application.DocumentManager.MdiActiveDocument.LockDocument(),
                   acTrans As Transaction = acCurDb.TransactionManager.StartTransaction()
-                Dim acCivDoc As CivilDocument = CivilApplication.ActiveDocument
                 Dim acAlign As Alignment = acTrans.GetObject(grdData.Rows(grdData.CurrentCell.RowIndex).Cells(0).Value, OpenMode.ForWrite)
-                Dim acAlign1 As AlignmentLine = acAlign.Entities(grdLine.Item(colAClass.Index, grdLine.CurrentCell.RowIndex).Tag)
+                Dim acLine As AlignmentLine = acAlign.Entities(grdLine.Item(colAClass.Index, grdLine.CurrentCell.RowIndex).Tag)
                 acAlign.UpgradeOpen()
                 Select Case grdLine.Columns(grdLine.CurrentCell.ColumnIndex).Name
                     Case colAMetka.Name
                         ' A cleared combo cell holds Nothing, which is written as an empty string.
                         If Len(grdLine.Item(colAMetka.Index, grdLine.CurrentCell.RowIndex).Value) > 0 Then
-                            acAlign1.CurveGroupIndex = grdLine.Item(colAMetka.Index, grdLine.CurrentCell.RowIndex).Value
+                            acLine.CurveGroupIndex = grdLine.Item(colAMetka.Index, grdLine.CurrentCell.RowIndex).Value
                         Else
-                            acAlign1.CurveGroupIndex = ""
+                            acLine.CurveGroupIndex = ""
                         End If
                     Case colAMetkaG.Name
-                        acAlign1.CurveGroupSubEntityIndex = grdLine.Item(colAMetkaG.Index, grdLine.CurrentCell.RowIndex).Value
+                        acLine.CurveGroupSubEntityIndex = grdLine.Item(colAMetkaG.Index, grdLine.CurrentCell.RowIndex).Value
                 End Select
                 acAlign.Update()
                 acTrans.Commit()
@@ -322,12 +321,11 @@ Public Class F_Align
         Dim acCurDb As Database = Application.DocumentManager.MdiActiveDocument.Database
         Using docLock = Application.DocumentManager.MdiActiveDocument.LockDocument(),
               acTrans As Transaction = acCurDb.TransactionManager.StartTransaction()
-            Dim acCivDoc As CivilDocument = CivilApplication.ActiveDocument
             Dim acAlign As Alignment = acTrans.GetObject(grdData.Rows(grdData.CurrentCell.RowIndex).Cells(0).Value, OpenMode.ForWrite)
             For i = 0 To grdLine.RowCount - 1
-                Dim acAlign1 As AlignmentLine = acAlign.Entities(grdLine.Item(colAClass.Index, i).Tag)
+                Dim acLine As AlignmentLine = acAlign.Entities(grdLine.Item(colAClass.Index, i).Tag)
                 grdLine.Item(colAMetkaG.Index, i).Value = i
-                acAlign1.CurveGroupSubEntityIndex = grdLine.Item(colAMetkaG.Index, i).Value
+                acLine.CurveGroupSubEntityIndex = grdLine.Item(colAMetkaG.Index, i).Value
             Next
             acAlign.Update()
             acTrans.Commit()
@@ -397,7 +395,6 @@ Public Class F_Align
             row(i) = grdPoint.SelectedRows(i).Cells(0).Value
         Next
         acEd.SetImpliedSelection(row)
-        row = Nothing
     End Sub
 
     '==================================================
@@ -441,7 +438,6 @@ Public Class F_Align
             row(i) = grdData.SelectedRows(i).Cells(0).Value
         Next
         acEd.SetImpliedSelection(row)
-        row = Nothing
     End Sub
 
     '==================================================
@@ -537,16 +533,16 @@ Public Class F_Align
                     If count = 2 Then count = 0
                     ' Arcs and spirals are skipped, as in UpdAlign; only straight lines are summed.
                     If Not TypeOf acAlign.Entities(j) Is AlignmentLine Then Continue For
-                    Dim acAlign1 As AlignmentLine = acAlign.Entities(j)
-                    If po.Contains(acAlign1.CurveGroupIndex) Then
+                    Dim acLine As AlignmentLine = acAlign.Entities(j)
+                    If po.Contains(acLine.CurveGroupIndex) Then
                         ' Area is length times the width text. Example: length 12.5 and width 1.25
                         ' give 15.625, shown as 15.63 with 2 decimals.
-                        grdObyom.Rows.Add(CStr(count) + "-" + acAlign.Name, acAlign1.CurveGroupSubEntityIndex, acAlign1.CurveGroupIndex, acAlign1.StartStation, FormatNumber(acAlign1.Length, form, , , 0), txtShirina.Text, FormatNumber(acAlign1.Length * txtShirina.Text, form, , , 0))
+                        grdObyom.Rows.Add(CStr(count) + "-" + acAlign.Name, acLine.CurveGroupSubEntityIndex, acLine.CurveGroupIndex, acLine.StartStation, FormatNumber(acLine.Length, decimals, , , TriState.False), txtShirina.Text, FormatNumber(acLine.Length * txtShirina.Text, decimals, , , TriState.False))
                         grdObyom.Item(0, grdObyom.RowCount - 1).Tag = count
                         count += 1
                     Else
-                        If pr.Contains(acAlign1.CurveGroupIndex) Then
-                            grdObyom.Rows.Add(acAlign.Name, acAlign1.CurveGroupSubEntityIndex, acAlign1.CurveGroupIndex, acAlign1.StartStation, FormatNumber(acAlign1.Length, form, , , 0), txtShirina.Text, FormatNumber(acAlign1.Length * txtShirina.Text, form, , , 0))
+                        If pr.Contains(acLine.CurveGroupIndex) Then
+                            grdObyom.Rows.Add(acAlign.Name, acLine.CurveGroupSubEntityIndex, acLine.CurveGroupIndex, acLine.StartStation, FormatNumber(acLine.Length, decimals, , , TriState.False), txtShirina.Text, FormatNumber(acLine.Length * txtShirina.Text, decimals, , , TriState.False))
                             count = 0
                         End If
                     End If
@@ -622,7 +618,7 @@ Public Class F_Align
     Private Sub grdObyom_CellEndEdit(sender As Object, e As DataGridViewCellEventArgs) Handles grdObyom.CellEndEdit
         If grdObyom.CurrentCell.ColumnIndex = 5 Then
             If Not IsNumeric(grdObyom.CurrentCell.Value) Then grdObyom.CurrentCell.Value = Val(grdObyom.CurrentCell.Value)
-            grdObyom.Rows(grdObyom.CurrentCell.RowIndex).Cells(6).Value = FormatNumber(grdObyom.Rows(grdObyom.CurrentCell.RowIndex).Cells(4).Value * grdObyom.Rows(grdObyom.CurrentCell.RowIndex).Cells(5).Value, form, , , 0)
+            grdObyom.Rows(grdObyom.CurrentCell.RowIndex).Cells(6).Value = FormatNumber(grdObyom.Rows(grdObyom.CurrentCell.RowIndex).Cells(4).Value * grdObyom.Rows(grdObyom.CurrentCell.RowIndex).Cells(5).Value, decimals, , , TriState.False)
             PeresSum()
         End If
     End Sub
@@ -703,39 +699,38 @@ Public Class F_Align
                     If acAlign.Name.Contains(txtShurfFiltr.Text) Then
                         Dim AllPoint(grdPoint.Rows.Count - 1) As Point2d
                         For o = 0 To grdPoint.Rows.Count - 1
-                            Dim ptt As Point2d = New Point2d(CDbl(grdPoint.Item(colX.Index, o).Value), CDbl(grdPoint.Item(colY.Index, o).Value))
-                            AllPoint.SetValue(ptt, o)
+                            AllPoint(o) = New Point2d(CDbl(grdPoint.Item(colX.Index, o).Value), CDbl(grdPoint.Item(colY.Index, o).Value))
                         Next
                         For j As Integer = 0 To acAlign.Entities.Count - 1
                             If Not TypeOf acAlign.Entities(j) Is AlignmentLine Then Continue For
-                            Dim acAlign1 As AlignmentLine = acAlign.Entities(j)
-                            Dim acST As Point2d = acAlign1.StartPoint
-                            Dim acEN As Point2d = acAlign1.EndPoint
+                            Dim acLine As AlignmentLine = acAlign.Entities(j)
+                            Dim acST As Point2d = acLine.StartPoint
+                            Dim acEN As Point2d = acLine.EndPoint
                             If j = 0 Then
                                 grdShurf.Rows.Add()
                                 grdShurf.Item(colShNameAlign.Index, grdShurf.Rows.Count - 1).Value = acAlign.Name
-                                grdShurf.Item(colShAX.Index, grdShurf.Rows.Count - 1).Value = FormatNumber(acST.Coordinate(0), form, , , 0)
-                                grdShurf.Item(colShAY.Index, grdShurf.Rows.Count - 1).Value = FormatNumber(acST.Coordinate(1), form, , , 0)
-                                grdShurf.Item(colShPK.Index, grdShurf.Rows.Count - 1).Value = acAlign1.StartStation
+                                grdShurf.Item(colShAX.Index, grdShurf.Rows.Count - 1).Value = FormatNumber(acST.Coordinate(0), decimals, , , TriState.False)
+                                grdShurf.Item(colShAY.Index, grdShurf.Rows.Count - 1).Value = FormatNumber(acST.Coordinate(1), decimals, , , TriState.False)
+                                grdShurf.Item(colShPK.Index, grdShurf.Rows.Count - 1).Value = acLine.StartStation
 
-                                Dim ZZ1 As Func(Of Point2d, Point2d, Double) = Function(p1, p2) Math.Sqrt((p1.X - p2.X) ^ 2 + (p1.Y - p2.Y) ^ 2)
-                                Dim First_PointLine1 As Point2d = AllPoint.OrderBy(Function(pt) ZZ1(New Point2d(acST.X, acST.Y), pt)).First()
-                                grdShurf.Item(colShurfName.Index, grdShurf.Rows.Count - 1).Value = grdPoint.Rows(Array.IndexOf(AllPoint, First_PointLine1)).Cells(2).Value
-                                grdShurf.Item(colShL.Index, grdShurf.Rows.Count - 1).Value = FormatNumber(Math.Sqrt((First_PointLine1.X - acST.X) ^ 2 + (First_PointLine1.Y - acST.Y) ^ 2), form, , , 0)
+                                Dim startDistance As Func(Of Point2d, Point2d, Double) = Function(p1, p2) Math.Sqrt((p1.X - p2.X) ^ 2 + (p1.Y - p2.Y) ^ 2)
+                                Dim startNearest As Point2d = AllPoint.OrderBy(Function(pt) startDistance(New Point2d(acST.X, acST.Y), pt)).First()
+                                grdShurf.Item(colShurfName.Index, grdShurf.Rows.Count - 1).Value = grdPoint.Rows(Array.IndexOf(AllPoint, startNearest)).Cells(2).Value
+                                grdShurf.Item(colShL.Index, grdShurf.Rows.Count - 1).Value = FormatNumber(Math.Sqrt((startNearest.X - acST.X) ^ 2 + (startNearest.Y - acST.Y) ^ 2), decimals, , , TriState.False)
                             End If
 
 
                             grdShurf.Rows.Add()
                             grdShurf.Item(colShNameAlign.Index, grdShurf.Rows.Count - 1).Value = acAlign.Name
-                            grdShurf.Item(colShAX.Index, grdShurf.Rows.Count - 1).Value = FormatNumber(acEN.Coordinate(0), form, , , 0)
-                            grdShurf.Item(colShAY.Index, grdShurf.Rows.Count - 1).Value = FormatNumber(acEN.Coordinate(1), form, , , 0)
-                            grdShurf.Item(colShPK.Index, grdShurf.Rows.Count - 1).Value = acAlign1.EndStation
+                            grdShurf.Item(colShAX.Index, grdShurf.Rows.Count - 1).Value = FormatNumber(acEN.Coordinate(0), decimals, , , TriState.False)
+                            grdShurf.Item(colShAY.Index, grdShurf.Rows.Count - 1).Value = FormatNumber(acEN.Coordinate(1), decimals, , , TriState.False)
+                            grdShurf.Item(colShPK.Index, grdShurf.Rows.Count - 1).Value = acLine.EndStation
 
 
-                            Dim ZZ As Func(Of Point2d, Point2d, Double) = Function(p1, p2) Math.Sqrt((p1.X - p2.X) ^ 2 + (p1.Y - p2.Y) ^ 2)
-                            Dim First_PointLine As Point2d = AllPoint.OrderBy(Function(pt) ZZ(New Point2d(acEN.X, acEN.Y), pt)).First()
-                            grdShurf.Item(colShurfName.Index, grdShurf.Rows.Count - 1).Value = grdPoint.Rows(Array.IndexOf(AllPoint, First_PointLine)).Cells(2).Value
-                            grdShurf.Item(colShL.Index, grdShurf.Rows.Count - 1).Value = FormatNumber(Math.Sqrt((First_PointLine.X - acEN.X) ^ 2 + (First_PointLine.Y - acEN.Y) ^ 2), form, , , 0)
+                            Dim distance As Func(Of Point2d, Point2d, Double) = Function(p1, p2) Math.Sqrt((p1.X - p2.X) ^ 2 + (p1.Y - p2.Y) ^ 2)
+                            Dim nearestPoint As Point2d = AllPoint.OrderBy(Function(pt) distance(New Point2d(acEN.X, acEN.Y), pt)).First()
+                            grdShurf.Item(colShurfName.Index, grdShurf.Rows.Count - 1).Value = grdPoint.Rows(Array.IndexOf(AllPoint, nearestPoint)).Cells(2).Value
+                            grdShurf.Item(colShL.Index, grdShurf.Rows.Count - 1).Value = FormatNumber(Math.Sqrt((nearestPoint.X - acEN.X) ^ 2 + (nearestPoint.Y - acEN.Y) ^ 2), decimals, , , TriState.False)
 
                             System.Windows.Forms.Application.DoEvents()
                         Next
@@ -754,23 +749,23 @@ Public Class F_Align
         If grdShurf.Rows.Count = 0 Then
             MsgBox("Таблица не содержит точек трасс", MsgBoxStyle.Information)
         Else
-            Dim docs As Autodesk.AutoCAD.ApplicationServices.Document = Application.DocumentManager.MdiActiveDocument
-            Dim edify As Editor = docs.Editor
+            Dim doc As Autodesk.AutoCAD.ApplicationServices.Document = Application.DocumentManager.MdiActiveDocument
+            Dim ed As Editor = doc.Editor
             Dim SelSur As TinSurface = Nothing
             Dim Opts As New PromptEntityOptions("Выберите поверхность: ")
             Opts.SetRejectMessage("Выберите корректную поверхность.")
             Opts.AddAllowedClass(GetType(TinSurface), True)
-            Dim Res As PromptEntityResult = edify.GetEntity(Opts)
+            Dim Res As PromptEntityResult = ed.GetEntity(Opts)
 
             If Res.Status = PromptStatus.OK Then
                 ' The surface stays open in this transaction while the points are added, with the
                 ' document locked for the points' nested transactions.
-                Using docLock = docs.LockDocument(),
-                      Trx As Transaction = docs.TransactionManager.StartTransaction
+                Using docLock = doc.LockDocument(),
+                      Trx As Transaction = doc.TransactionManager.StartTransaction
                     Try
                         SelSur = TryCast(Trx.GetObject(Res.ObjectId, OpenMode.ForRead), TinSurface)
                     Catch ex As Autodesk.AutoCAD.Runtime.Exception
-                        edify.WriteMessage("Ошибка при обработке поверхности: " & ex.Message)
+                        ed.WriteMessage("Ошибка при обработке поверхности: " & ex.Message)
                         Trx.Abort()
                     End Try
                     tsWork.Visible = True
@@ -791,7 +786,7 @@ Public Class F_Align
                     Trx.Commit()
                 End Using
             Else
-                edify.WriteMessage("Отменено пользователем.")
+                ed.WriteMessage("Отменено пользователем.")
                 Exit Sub
             End If
             PointTable()
@@ -800,15 +795,15 @@ Public Class F_Align
     End Sub
 
     Private Sub tsMoveStruct_Click(sender As Object, e As EventArgs) Handles tsMoveStruct.Click
-        Dim mName01 As Editor = Application.DocumentManager.MdiActiveDocument.Editor
-        Dim strIdOpt01 As New PromptEntityOptions(vbLf & "Выберите колодец")
-        strIdOpt01.SetRejectMessage(vbLf & "Должен быть колодец")
-        strIdOpt01.AddAllowedClass(GetType([Structure]), True)
-        Dim strIdRes01 As PromptEntityResult = mName01.GetEntity(strIdOpt01)
-        If Not strIdRes01.Status = PromptStatus.OK Then
+        Dim ed As Editor = Application.DocumentManager.MdiActiveDocument.Editor
+        Dim opt As New PromptEntityOptions(vbLf & "Выберите колодец")
+        opt.SetRejectMessage(vbLf & "Должен быть колодец")
+        opt.AddAllowedClass(GetType([Structure]), True)
+        Dim res As PromptEntityResult = ed.GetEntity(opt)
+        If Not res.Status = PromptStatus.OK Then
             Exit Sub
         Else
-            Dim selID As ObjectId = strIdRes01.ObjectId
+            Dim selID As ObjectId = res.ObjectId
             Using docLock = Application.DocumentManager.MdiActiveDocument.LockDocument(),
                   mTransaction As Transaction = Application.DocumentManager.MdiActiveDocument.Database.TransactionManager.StartTransaction
                 ' The last argument opens the structure even on a locked layer.
