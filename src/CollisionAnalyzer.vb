@@ -86,22 +86,22 @@ Public Class CollisionAnalyzer
     ''' step vertex is at 90, and the end station is added as a last vertex.
     ''' </summary>
     Private Shared Function BuildAlignmentPolyline(align As Alignment, stepMeters As Double) As Polyline
-        Dim sta = align.StartingStation
-        Dim eta = align.EndingStation
+        Dim startSta = align.StartingStation
+        Dim endSta = align.EndingStation
         Dim pl As New Polyline()
         pl.SetDatabaseDefaults()
         Dim i = 0
-        Dim s = sta
-        While s <= eta + 0.0001
+        Dim s = startSta
+        While s <= endSta + 0.0001
             Dim x = 0.0, y = 0.0
             align.PointLocation(s, 0.0, x, y)
             pl.AddVertexAt(i, New Point2d(x, y), 0, 0, 0)
             i += 1
             s += stepMeters
         End While
-        If s - stepMeters < eta - 0.0001 Then
+        If s - stepMeters < endSta - 0.0001 Then
             Dim x = 0.0, y = 0.0
-            align.PointLocation(eta, 0.0, x, y)
+            align.PointLocation(endSta, 0.0, x, y)
             pl.AddVertexAt(i, New Point2d(x, y), 0, 0, 0)
         End If
         Return pl
@@ -112,7 +112,7 @@ Public Class CollisionAnalyzer
     ''' </summary>
     Private Shared Function GetObjectsOnLayer(layerName As String, ed As Editor) As ObjectIdCollection
         Dim oids As New ObjectIdCollection
-        Dim tv() = {New TypedValue(8, layerName)}
+        Dim tv() = {New TypedValue(DxfCode.LayerName, layerName)}
         Dim filter As New SelectionFilter(tv)
         Dim r = ed.SelectAll(filter)
         If r.Status = PromptStatus.OK Then
@@ -154,7 +154,7 @@ Public Class CollisionAnalyzer
                 ' نقطة/بلوك: نفترض نقطة
                 Dim ext = ent.GeometricExtents
                 Dim p1 As New Point3d((ext.MinPoint.X + ext.MaxPoint.X) / 2, (ext.MinPoint.Y + ext.MaxPoint.Y) / 2, 0)
-                Dim p2 = DirectCast(pl, Curve).GetClosestPointTo(p1, False)
+                Dim p2 = pl.GetClosestPointTo(p1, False)
                 Dim dx = 0.0, dy = 0.0
                 If p2.X < ext.MinPoint.X Then dx = ext.MinPoint.X - p2.X
                 If p2.X > ext.MaxPoint.X Then dx = p2.X - ext.MaxPoint.X

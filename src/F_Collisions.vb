@@ -238,7 +238,7 @@ Public Class F_Collisions
         ' 0.
         Dim min As New Point3d(pt.X - size, pt.Y - size, 0)
         Dim max As New Point3d(pt.X + size, pt.Y + size, 0)
-        Zoom(New Point3d(pt.X - size, pt.Y - size, 0), New Point3d(pt.X + size, pt.Y + size, 0), New Point3d(0, 0, 0), 1.0)
+        Zoom(min, max, New Point3d(0, 0, 0), 1.0)
     End Sub
 
     Private Sub DrawTempMarker(pt As Point3d, radius As Double)

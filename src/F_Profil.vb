@@ -35,8 +35,7 @@ Public Class F_Profil
                     txtStartStation.Text = selectedProfileView.StationStart
                     txtEndStation.Text = selectedProfileView.StationEnd
 
-                    Dim alignmentID As ObjectId = selectedProfileView.AlignmentId
-                    selectedAlignmentId = alignmentID
+                    selectedAlignmentId = selectedProfileView.AlignmentId
                     Dim selectedAlignment As Alignment = TryCast(tr.GetObject(selectedAlignmentId, OpenMode.ForRead), Alignment)
                     lblProfileView.Text = $"{lblProfileView.Text & vbNewLine}трасса {selectedAlignment.Name}"
 

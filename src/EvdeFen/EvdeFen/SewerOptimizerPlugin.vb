@@ -17,7 +17,7 @@ Public Class SewerOptimizerPlugin
     <CommandMethod("SEWER_OPTIMIZER")>
     Public Sub SewerOptimizerCommand()
         If Not MyPlugin.IsAuthorized Then
-            System.Windows.MessageBox.Show("Приятно что знаете команды, но активировать прийдётся.", 64)
+            System.Windows.MessageBox.Show("Приятно что знаете команды, но активировать прийдётся.", vbOKOnly + vbInformation)
             Return
         End If
         Try
@@ -35,8 +35,7 @@ Public Class SewerOptimizerPlugin
     Private Shared Function FindSurfaceByName(name As String) As ObjectId
         Dim doc = Application.DocumentManager.MdiActiveDocument
         Dim civilDoc = CivilApplication.ActiveDocument
-        For Each idObj In civilDoc.GetSurfaceIds()
-            Dim surfId As ObjectId = idObj
+        For Each surfId As ObjectId In civilDoc.GetSurfaceIds()
             Using tr = doc.Database.TransactionManager.StartTransaction()
                 Dim tin = TryCast(tr.GetObject(surfId, OpenMode.ForRead), TinSurface)
                 If tin IsNot Nothing AndAlso tin.Name = name Then
@@ -131,7 +130,7 @@ Public Class SewerOptimizerPlugin
                 btr.AppendEntity(pl)
                 tr.AddNewlyCreatedDBObject(pl, True)
                 Dim lenAccum As Double = 0.0
-                Dim startDepth As Double = startGroundZ - settings.StartDepth
+                Dim startInvertZ As Double = startGroundZ - settings.StartDepth
                 For i As Integer = 0 To path.Count - 1
                     If i > 0 Then
                         Dim prev = nodes(path(i - 1))
@@ -145,7 +144,7 @@ Public Class SewerOptimizerPlugin
                     Dim nCur = nodes(path(i))
                     ' This uses the same formula as the search, so the drawn inverts match the
                     ' cover test. The length is accumulated in plan along the route.
-                    Dim bottomZ = startDepth + lenAccum * settings.Slope
+                    Dim bottomZ = startInvertZ + lenAccum * settings.Slope
                     Dim vert As New PolylineVertex3d(
                         New Point3d(nCur.X, nCur.Y, bottomZ))
                     pl.AppendVertex(vert)
@@ -170,7 +169,6 @@ Public Class SewerOptimizerPlugin
         ed.WriteMessage(vbLf & "Готово.")
     End Sub
     Private Shared Function GetCurrentLayerName(db As Database, tr As Transaction) As String
-        Dim lt = DirectCast(tr.GetObject(db.LayerTableId, OpenMode.ForRead), LayerTable)
         Dim ltr = DirectCast(tr.GetObject(db.Clayer, OpenMode.ForRead), LayerTableRecord)
         Return ltr.Name
     End Function
@@ -234,9 +232,9 @@ Public Class SewerOptimizerPlugin
             Dim dx = nodes(idA).X - nodes(idB).X
             Dim dy = nodes(idA).Y - nodes(idB).Y
 
-            Dim lenght = Math.Sqrt(dx * dx + dy * dy)
+            Dim length = Math.Sqrt(dx * dx + dy * dy)
             Dim key = MakeEdgeKey(idA, idB)
-            edges.Add(New Edge With {.A = idA, .B = idB, .Length = lenght, .Key = key})
+            edges.Add(New Edge With {.A = idA, .B = idB, .Length = length, .Key = key})
         Next
     End Sub
     ''' <summary>
@@ -294,7 +292,7 @@ Public Class SewerOptimizerPlugin
                                            surface As TinSurface,
                                            startNode As Integer,
                                            startGroundZ As Double,
-                                           startDepthStart As Double,
+                                           startDepth As Double,
                                            minDepth As Double,
                                            slope As Double,
                                            k As Integer,
@@ -307,29 +305,29 @@ Public Class SewerOptimizerPlugin
         ' least two nodes remains.
         For attempt As Integer = 1 To maxAttempts
 
-            Dim pathesAndLen = FindLongestValidRoute(nodes, edges, surface,
+            Dim route = FindLongestValidRoute(nodes, edges, surface,
                                                      startNode, startGroundZ,
-                                                     startDepthStart, minDepth,
+                                                     startDepth, minDepth,
                                                      slope, bannedEdges)
 
-            If pathesAndLen Is Nothing OrElse pathesAndLen.Count < 2 Then
+            If route Is Nothing OrElse route.Count < 2 Then
                 Exit For
             End If
 
-            Dim len = ComputeRouteLength(pathesAndLen, nodes)
-            Dim sig = String.Join("-", pathesAndLen)
+            Dim len = ComputeRouteLength(route, nodes)
+            Dim sig = String.Join("-", route)
             ' Routes are compared by their joined node sequence, such as "0-4-9". A repeat gets a
             ' random edge banned instead of being stored.
             If allRoutes.Any(Function(r) String.Join("-", r.Item1) = sig) Then
-                BanRandomEdgeFromRoute(pathesAndLen, bannedEdges)
+                BanRandomEdgeFromRoute(route, bannedEdges)
                 Continue For
             End If
-            allRoutes.Add(New Tuple(Of List(Of Integer), Double)(pathesAndLen, len))
+            allRoutes.Add(New Tuple(Of List(Of Integer), Double)(route, len))
 
             If allRoutes.Count >= k Then Exit For
             ' Banning the longest edge of the route just found makes the next search return a
             ' different route.
-            BanBestEdgeFromRoute(pathesAndLen, nodes, bannedEdges)
+            BanBestEdgeFromRoute(route, nodes, bannedEdges)
         Next
 
         Return allRoutes
@@ -390,7 +388,7 @@ Public Class SewerOptimizerPlugin
                                                   surface As TinSurface,
                                                   startNode As Integer,
                                                   startGroundZ As Double,
-                                                  startDepthStart As Double,
+                                                  startDepth As Double,
                                                   minDepth As Double,
                                                   slope As Double,
                                                   bannedEdges As HashSet(Of String)) As List(Of Integer)
@@ -414,7 +412,7 @@ Public Class SewerOptimizerPlugin
         Dim currentPath As New List(Of Integer)()
 
         currentPath.Add(startNode)
-        DFS(startNode, 0.0, startGroundZ, startDepthStart, minDepth, slope,
+        DFS(startNode, 0.0, startGroundZ, startDepth, minDepth, slope,
             nodes, adj, surface,
             visited, currentPath, bestPath, bestLen)
 
@@ -424,7 +422,7 @@ Public Class SewerOptimizerPlugin
     Private Shared Sub DFS(node As Integer,
                            currentLen As Double,
                            startGroundZ As Double,
-                           startDepthStart As Double,
+                           startDepth As Double,
                            minDepth As Double,
                            slope As Double,
                            nodes As List(Of Node),
@@ -463,14 +461,14 @@ Public Class SewerOptimizerPlugin
             ' point is the low end of every route. Example: ground 100.0 and StartDepth 3.0 give
             ' an invert of 97.0; after 200 m at 0.005 the invert is 98.0, and a node with ground
             ' 99.6 has 1.6 of cover.
-            Dim startDepth = startGroundZ - startDepthStart
-            Dim bottomZ = startDepth + newLen * slope
+            Dim startInvertZ = startGroundZ - startDepth
+            Dim bottomZ = startInvertZ + newLen * slope
             Dim cover = groundZ - bottomZ
             ' Cover must be strictly greater than MinDepth; a node with exactly MinDepth is
             ' rejected. Cover is checked only at nodes, never at points between them.
             If cover <= minDepth Then Continue For
             currentPath.Add(e.B)
-            DFS(e.B, newLen, startGroundZ, startDepthStart, minDepth, slope,
+            DFS(e.B, newLen, startGroundZ, startDepth, minDepth, slope,
                 nodes, adj, surface,
                 visited, currentPath, bestPath, bestLen)
             currentPath.RemoveAt(currentPath.Count - 1)
@@ -648,8 +646,7 @@ Public Class SewerOptimizerPlugin
 
             Dim list As New List(Of String)
 
-            For Each idObj In civilDoc.GetSurfaceIds()
-                Dim surfId As ObjectId = idObj
+            For Each surfId As ObjectId In civilDoc.GetSurfaceIds()
                 Using tr = doc.Database.TransactionManager.StartTransaction()
                     Dim tin = TryCast(tr.GetObject(surfId, OpenMode.ForRead), TinSurface)
                     If tin IsNot Nothing Then
