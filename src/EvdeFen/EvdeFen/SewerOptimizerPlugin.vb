@@ -17,7 +17,7 @@ Public Class SewerOptimizerPlugin
     <CommandMethod("SEWER_OPTIMIZER")>
     Public Sub SewerOptimizerCommand()
         If Not MyPlugin.IsAuthorized Then
-            System.Windows.MessageBox.Show("Приятно что знаете команды, но активировать прийдётся.", vbOKOnly + vbInformation)
+            System.Windows.MessageBox.Show("Приятно что знаете команды, но активировать прийдётся.", 64)
             Return
         End If
         Try
