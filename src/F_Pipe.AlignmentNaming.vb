@@ -47,7 +47,7 @@ Partial Public Class F_Pipe
         Dim kol, ugol, perekhod As Integer
         ' These reads sit outside the Try; they rely on the TextChanged handlers keeping the
         ' counter boxes numeric.
-        kol = txtNkol.Text
+        kol = txtNKol.Text
         ugol = txtNUgol.Text
         perekhod = txtNPerehod.Text
         lblIndex.Text = $"Начальный индекс: колодец - {kol}, угол - {ugol}, переход - {perekhod}"
@@ -93,19 +93,19 @@ Partial Public Class F_Pipe
                             ' plan position equals the start point; with none, the name stays empty
                             ' and the depth 0.
                             For Each myStructRow As DataGridViewRow In Me.grdStruct.Rows
-                                Dim myPoint As [Structure] = tr.GetObject(grdStruct.Item(Me.colSIDS.Index, myStructRow.Index).Value, OpenMode.ForRead, False, True)
+                                Dim myStruct As [Structure] = tr.GetObject(grdStruct.Item(Me.colSIDS.Index, myStructRow.Index).Value, OpenMode.ForRead, False, True)
                                 Dim point2 As Point2d
-                                point2 = New Point2d(myPoint.Location.X, myPoint.Location.Y)
+                                point2 = New Point2d(myStruct.Location.X, myStruct.Location.Y)
                                 If point1.Equals(point2) Then
                                     Try
                                         ' Two decimals with digit grouping off, so the text converts
                                         ' back to Decimal. Structures with no connected pipe depth
                                         ' fall back to 0.
-                                        mydepth = FormatNumber(myPoint.PipeLowestBottomDepth, 2, , , TriState.False)
+                                        mydepth = FormatNumber(myStruct.PipeLowestBottomDepth, 2, , , TriState.False)
                                     Catch ex As Exception
                                         mydepth = 0
                                     End Try
-                                    iname = myPoint.Description
+                                    iname = myStruct.Description
                                 End If
                             Next
                             startRow.Cells(colNImya.Index).Value = iname
@@ -119,12 +119,12 @@ Partial Public Class F_Pipe
                 End If
                 ' An angle needs a previous and a next point, so it is computed only for inner
                 ' rows; the end rows keep the 0 they were added with.
-                For i As Integer = 1 To grdImya.Rows.Count - 2 Step 1
+                For i As Integer = 1 To grdImya.Rows.Count - 2
                     Me.grdImya.Item(Me.colNUgol.Index, i).Value = Math.Round(CalculateAngle(Me.grdImya.Item(Me.colNX.Index, i - 1).Value, Me.grdImya.Item(Me.colNY.Index, i - 1).Value,
                         Me.grdImya.Item(Me.colNX.Index, i).Value, Me.grdImya.Item(Me.colNY.Index, i).Value,
                         Me.grdImya.Item(Me.colNX.Index, i + 1).Value, Me.grdImya.Item(Me.colNY.Index, i + 1).Value))
                 Next
-                For index As Integer = 0 To Me.grdImya.Rows.Count - 1 Step 1
+                For index As Integer = 0 To Me.grdImya.Rows.Count - 1
                     ' Any row with a structure type is numbered as a well, whatever its angle;
                     ' only the remaining points split into transitions and bends.
                     If Me.grdImya.Item(Me.colNTip.Index, index).Value <> "" Then
@@ -158,7 +158,7 @@ Partial Public Class F_Pipe
             MsgBox(ex.Message)
             ' On failure all three counters return to their values from the start of this call,
             ' undoing any partial increments.
-            Me.txtNkol.Text = kol
+            Me.txtNKol.Text = kol
             Me.txtNUgol.Text = ugol
             Me.txtNPerehod.Text = perekhod
         End Try
@@ -185,7 +185,7 @@ Partial Public Class F_Pipe
             Me.tsProgress.Visible = True
             Me.tsProgress.Maximum = Me.grdImya.Rows.Count
             Me.tsProgress.Value = 0
-            For i As Integer = 0 To Me.grdImya.Rows.Count - 1 Step 1
+            For i As Integer = 0 To Me.grdImya.Rows.Count - 1
                 ' Only rows that carry a structure ID are written, so rows with no ID are skipped.
                 If Not IsNothing(Me.grdImya.Item(Me.colNID.Index, i).Value) Then
                     Try
@@ -250,7 +250,7 @@ Partial Public Class F_Pipe
     ''' </summary>
     Private Sub ToolStripButton3_Click(sender As Object, e As EventArgs) Handles ToolStripButton3.Click
         Dim MAX As Integer = 0
-        For i As Integer = 0 To grdAlign.RowCount - 1 Step 1
+        For i As Integer = 0 To grdAlign.RowCount - 1
             Dim matches = From M As Match In Regex.Matches(grdAlign.Item(colTrassa.Index, i).Value, "\d+")
                           Select M.Groups(0).Value
             Dim numbers As String() = matches.ToArray
@@ -263,7 +263,7 @@ Partial Public Class F_Pipe
                 MAX = Len(grdAlign.Item(colNAS.Index, i).Value)
             End If
         Next
-        For i As Integer = 0 To grdAlign.RowCount - 1 Step 1
+        For i As Integer = 0 To grdAlign.RowCount - 1
             ' Padding happens before the empty-name check, so empty names still receive a padded
             ' key.
             Do While MAX <> Len(grdAlign.Item(colNAS.Index, i).Value)
@@ -293,7 +293,7 @@ Partial Public Class F_Pipe
         If saveFileDialog.ShowDialog(Me) = DialogResult.OK Then
             ' A box ticked last is still in edit mode, as the toolbar button takes no focus.
             Me.grdAlign.EndEdit()
-            For i As Integer = 0 To Me.grdAlign.Rows.Count - 1 Step 1
+            For i As Integer = 0 To Me.grdAlign.Rows.Count - 1
                 'если трасса выбрана для печати
                 If Me.grdAlign.Rows(i).Cells(0).Value = True Then
                     'записываем название трассы
@@ -306,7 +306,7 @@ Partial Public Class F_Pipe
                     Else
                         allText = allText & vbNewLine & "Участок " & Me.grdAlign.Rows(i).Cells(2).Value
                     End If
-                    For j As Integer = 0 To Me.grdImya.Rows.Count - 1 Step 1
+                    For j As Integer = 0 To Me.grdImya.Rows.Count - 1
                         ' Fields are separated by semicolons. Each section starts with a header
                         ' line naming the route and ends with a total line and a blank line.
                         allText = allText & vbNewLine & Me.grdImya.Item(Me.colNImya.Index, j).Value & ";" & Me.grdImya.Item(Me.colNPK.Index, j).Value & ";" & Me.grdImya.Item(Me.colNDiam.Index, j).Value & ";" & Me.grdImya.Item(Me.colNDeth.Index, j).Value & ";" & Me.grdImya.Item(Me.colNDeth.Index, j).Value

@@ -92,7 +92,6 @@ Partial Public Class F_Pipe
             Dim vT3 As Vector3d = vT1.CrossProduct(vT2)
 
             Dim m As Matrix3d
-            m = New Matrix3d
             ' The third axis is the cross product of the first two, so three collinear source
             ' points give a zero axis and no usable alignment.
             m = Matrix3d.AlignCoordinateSystem(p1, v1, v2, v3, pT1, vT1, vT2, vT3)
@@ -295,7 +294,7 @@ Partial Public Class F_Pipe
 
     Private Sub РедактироватьНаПрофилеToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles РедактироватьНаПрофилеToolStripMenuItem.Click
         ' Repeats until a pick is cancelled or the picked part is neither a structure nor a pipe.
-        While (1 = 1)
+        While True
             Dim ed As Editor = Application.DocumentManager.MdiActiveDocument.Editor
             Dim peo As New PromptEntityOptions(vbLf & "Выберите часть сети на виде профиля: ")
             peo.SetRejectMessage(vbLf & "Только части сети на виде профиля!")
@@ -303,7 +302,6 @@ Partial Public Class F_Pipe
             Dim per As PromptEntityResult = ed.GetEntity(peo)
             If per.Status <> PromptStatus.OK Then Exit While
             Dim doc As Autodesk.AutoCAD.ApplicationServices.Document = Application.DocumentManager.MdiActiveDocument
-            Dim db As Database = doc.Database
             Using docLock = doc.LockDocument(),
                   tr As Transaction = Application.DocumentManager.MdiActiveDocument.Database.TransactionManager.StartTransaction
                 Dim pvprt As Autodesk.Civil.DatabaseServices.ProfileViewPart = CType(tr.GetObject(per.ObjectId, OpenMode.ForRead), Autodesk.Civil.DatabaseServices.ProfileViewPart)

@@ -98,7 +98,6 @@ Partial Public Class F_Pipe
             obIds(i) = CType(grdPipe(colPIds.Index, grdPipe.SelectedRows(i).Index).Value, ObjectId)
         Next
         ed.SetImpliedSelection(obIds)
-        obIds = Nothing
     End Sub
 
     Private Sub cSelectD_Click(sender As Object, e As EventArgs) Handles cSelectD.Click
@@ -109,7 +108,6 @@ Partial Public Class F_Pipe
             obIds(i) = CType(grdStruct(colSIDS.Index, grdStruct.SelectedRows(i).Index).Value, ObjectId)
         Next
         ed.SetImpliedSelection(obIds)
-        obIds = Nothing
     End Sub
 
     Private Sub cmsPipe_Opening(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles cmsPipe.Opening
@@ -275,20 +273,19 @@ Partial Public Class F_Pipe
                 If er.Status <> PromptStatus.OK Then
                     Exit Sub
                 End If
-                Dim ids As ObjectId = er.ObjectId
-                Dim P As Pipe = tr.GetObject(ids, OpenMode.ForRead)
+                Dim P As Pipe = tr.GetObject(er.ObjectId, OpenMode.ForRead)
                 ' The picked pipe's end elevations are read before P is reused as the loop
                 ' variable.
-                Dim St_Point As Double = P.StartPoint.Z
-                Dim En_Point As Double = P.EndPoint.Z
+                Dim startZ As Double = P.StartPoint.Z
+                Dim endZ As Double = P.EndPoint.Z
                 ' Start Z is copied to each target's start and end Z to its end, whatever
                 ' direction the targets run. If the picked pipe is also selected, it is rewritten
                 ' with its own values.
                 For i = 0 To grdPipe.SelectedRows.Count - 1
                     Try
                         P = tr.GetObject(grdPipe(colPIds.Index, grdPipe.SelectedRows(i).Index).Value, OpenMode.ForWrite)
-                        P.StartPoint = New Point3d(P.StartPoint.X, P.StartPoint.Y, St_Point)
-                        P.EndPoint = New Point3d(P.EndPoint.X, P.EndPoint.Y, En_Point)
+                        P.StartPoint = New Point3d(P.StartPoint.X, P.StartPoint.Y, startZ)
+                        P.EndPoint = New Point3d(P.EndPoint.X, P.EndPoint.Y, endZ)
                     Catch ex As Exception
                         MsgBox(ex.Message)
                     End Try

@@ -136,9 +136,8 @@ Partial Public Class F_Pipe
 
                             For Each labelId As ObjectId In objCollection
 
-                                Dim labelStruct As ObjectId = labelId
-                                Dim labelStruct1 As Label = CType(tr.GetObject(labelStruct, OpenMode.ForRead), Label)
-                                grdLabel.Rows.Add(labelStruct, structure1.Description, labelStruct1.StyleName, labelStruct1.StartPoint)
+                                Dim labelStruct As Label = CType(tr.GetObject(labelId, OpenMode.ForRead), Label)
+                                grdLabel.Rows.Add(labelId, structure1.Description, labelStruct.StyleName, labelStruct.StartPoint)
 
                             Next
 
@@ -170,7 +169,6 @@ Partial Public Class F_Pipe
                 ' Every listed label becomes the pickfirst selection. colIDL must hold ObjectId
                 ' values.
                 ed.SetImpliedSelection(objid0)
-                objid0 = Nothing
             End If
         End If
     End Sub
@@ -184,7 +182,7 @@ Partial Public Class F_Pipe
             ' style are selected together.
             Dim s1 As String = grdLabel(colNameL.Index, grdLabel.CurrentCell.RowIndex).Value
             X = 0
-            For k As Integer = 0 To grdLabel.Rows.Count - 1 Step 1
+            For k As Integer = 0 To grdLabel.Rows.Count - 1
                 If grdLabel(colNameL.Index, k).Value = s1 Then
                     X += 1
                 End If
@@ -192,14 +190,13 @@ Partial Public Class F_Pipe
             Dim objid0(X - 1) As ObjectId
 
             Dim n As Integer = 0
-            For k As Integer = 0 To grdLabel.Rows.Count - 1 Step 1
+            For k As Integer = 0 To grdLabel.Rows.Count - 1
                 If grdLabel(colNameL.Index, k).Value = s1 Then
                     objid0(n) = CType(grdLabel(colIDL.Index, k).Value, ObjectId)
                     n += 1
                 End If
             Next
             ed.SetImpliedSelection(objid0)
-            objid0 = Nothing
         Else
             MsgBox("Необходимо что бы в таблице меток были данные")
         End If
@@ -214,7 +211,7 @@ Partial Public Class F_Pipe
             Dim s1 As String = ""
             ' Descriptions are joined with single spaces, so a mask can match across two
             ' neighbouring descriptions.
-            For k As Integer = 0 To grdStruct.Rows.Count - 1 Step 1
+            For k As Integer = 0 To grdStruct.Rows.Count - 1
                 If k = 0 Then
                     s1 = grdStruct(colSPrim.Index, k).Value
                 Else
@@ -300,21 +297,20 @@ Partial Public Class F_Pipe
             Dim rs As PromptEntityResult = ed.GetEntity(peo)
             If rs.Status <> PromptStatus.OK Then Return
             'писать
-            Dim doceb0 As Database = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.Database
             Using docLock = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.LockDocument(),
                   tr As Transaction = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.Database.TransactionManager.StartTransaction()
-                Dim structure0 As ProfileViewPart = tr.GetObject(rs.ObjectId, OpenMode.ForRead)
+                Dim pvPart As ProfileViewPart = tr.GetObject(rs.ObjectId, OpenMode.ForRead)
                 ' The profile view part is resolved to its model part. A pipe part fails the cast
                 ' to Structure below, and the message is shown.
-                Dim structure01 As Part = tr.GetObject(structure0.ModelPartId, OpenMode.ForRead)
-                Dim objCollection As ObjectIdCollection = structure01.GetProfileViewsDisplayingMe()
+                Dim modelPart As Part = tr.GetObject(pvPart.ModelPartId, OpenMode.ForRead)
+                Dim objCollection As ObjectIdCollection = modelPart.GetProfileViewsDisplayingMe()
                 Try
-                    Dim structure_m As [Structure] = structure01
+                    Dim fStruct As [Structure] = modelPart
                     ' The part was opened for read, so it must be upgraded before Description can
                     ' be set.
-                    structure_m.UpgradeOpen()
-                    structure_m.Description = vl
-                    structure_m.DowngradeOpen()
+                    fStruct.UpgradeOpen()
+                    fStruct.Description = vl
+                    fStruct.DowngradeOpen()
                     ' The counter advances only when a structure was renamed.
                     txtNum.Text = CStr(CDbl(txtNum.Text) + 1)
                 Catch ex As Exception
@@ -341,7 +337,7 @@ Partial Public Class F_Pipe
     Private Sub txtUgolMask_TextChanged(sender As Object, e As EventArgs) Handles txtUgolMask.TextChanged
         Try
             Dim s1 As String = ""
-            For k As Integer = 0 To grdStruct.Rows.Count - 1 Step 1
+            For k As Integer = 0 To grdStruct.Rows.Count - 1
                 If k = 0 Then
                     s1 = grdStruct(colSPrim.Index, k).Value
                 Else
@@ -395,7 +391,7 @@ Partial Public Class F_Pipe
     Private Sub txtPointMask_TextChanged(sender As Object, e As EventArgs) Handles txtPointMask.TextChanged
         Try
             Dim s1 As String = ""
-            For k As Integer = 0 To grdStruct.Rows.Count - 1 Step 1
+            For k As Integer = 0 To grdStruct.Rows.Count - 1
                 If k = 0 Then
                     s1 = grdStruct(colSPrim.Index, k).Value
                 Else
@@ -467,7 +463,7 @@ Partial Public Class F_Pipe
                   trns As Transaction = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.Database.TransactionManager.StartTransaction()
                 ' All selected rows are updated in one transaction. A row whose write fails is
                 ' skipped without a message.
-                For k As Integer = 0 To grdStruct.SelectedRows.Count - 1 Step 1
+                For k As Integer = 0 To grdStruct.SelectedRows.Count - 1
                     Try
                         Dim fStruct As [Structure] = trns.GetObject(CType(grdStruct(colSIDS.Index, grdStruct.SelectedRows(k).Index).Value, ObjectId), OpenMode.ForWrite, False, True)
                         ' The text is appended, so running this twice adds it twice.
@@ -492,6 +488,5 @@ Partial Public Class F_Pipe
             objid0(cx) = CType(grdLabel(colIDL.Index, grdLabel.SelectedRows(cx).Index).Value, ObjectId)
         Next
         ed.SetImpliedSelection(objid0)
-        objid0 = Nothing
     End Sub
 End Class

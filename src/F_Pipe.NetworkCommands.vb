@@ -19,13 +19,13 @@ Partial Public Class F_Pipe
             peo.AddAllowedClass(GetType(Autodesk.Civil.DatabaseServices.Structure), True)
             Dim per = ed.GetEntity(peo)
             If per.Status <> PromptStatus.OK Then Return
-            Dim IdPoint As ObjectId = per.ObjectId
+            Dim structureId As ObjectId = per.ObjectId
 
             ' A form event has to lock the document before it writes to the drawing.
             Using docLock = Application.DocumentManager.MdiActiveDocument.LockDocument(),
                   trans As Transaction = Application.DocumentManager.MdiActiveDocument.Database.TransactionManager.StartTransaction()
                 ' The last argument opens the manhole even when it sits on a locked layer.
-                Dim K As [Structure] = DirectCast(trans.GetObject(IdPoint, OpenMode.ForRead, False, True), [Structure])
+                Dim K As [Structure] = DirectCast(trans.GetObject(structureId, OpenMode.ForRead, False, True), [Structure])
                 Dim str As String = InputBox("Укажите новое имя '" & K.Description & "'", "Переименовать колодец", K.Description)
                 ' A cancelled or empty input leaves the name as it was. The transaction is still
                 ' committed and the loop asks for the next manhole.
@@ -57,10 +57,8 @@ Partial Public Class F_Pipe
             ' get the alignment. Everything is committed together at the end.
             For k As Integer = 0 To grdStruct.SelectedRows.Count - 1
                 Try
-                    Dim conStruct As [Structure] = DirectCast(trans.GetObject(CObj(grdStruct(colSIDS.Index, grdStruct.SelectedRows(k).Index).Value), OpenMode.ForWrite, False, True), [Structure])
-                    Dim itm As AlignmentItem = CType(cmbAligment.SelectedItem, AlignmentItem)
-                    Dim SquirrelId As ObjectId = itm.Id
-                    conStruct.RefAlignmentId = SquirrelId
+                    Dim conStruct As [Structure] = DirectCast(trans.GetObject(grdStruct(colSIDS.Index, grdStruct.SelectedRows(k).Index).Value, OpenMode.ForWrite, False, True), [Structure])
+                    conStruct.RefAlignmentId = CType(cmbAligment.SelectedItem, AlignmentItem).Id
                     grdStruct(colSAligm.Index, grdStruct.SelectedRows(k).Index).Value = cmbAligment.Text
                 Catch ex As Exception
                     MsgBox(ex.Message)
@@ -80,10 +78,8 @@ Partial Public Class F_Pipe
             ' Same as for manholes: a failing pipe does not stop the rest.
             For k As Integer = 0 To grdPipe.SelectedRows.Count - 1
                 Try
-                    Dim conPipe As Pipe = DirectCast(trans.GetObject(CObj(grdPipe(colPIds.Index, grdPipe.SelectedRows(k).Index).Value), OpenMode.ForWrite, False, True), Pipe)
-                    Dim itm As AlignmentItem = CType(cmbAligment.SelectedItem, AlignmentItem)
-                    Dim SquirrelId As ObjectId = itm.Id
-                    conPipe.RefAlignmentId = SquirrelId
+                    Dim conPipe As Pipe = DirectCast(trans.GetObject(grdPipe(colPIds.Index, grdPipe.SelectedRows(k).Index).Value, OpenMode.ForWrite, False, True), Pipe)
+                    conPipe.RefAlignmentId = CType(cmbAligment.SelectedItem, AlignmentItem).Id
                     grdPipe(colPAligm.Index, grdPipe.SelectedRows(k).Index).Value = cmbAligment.Text
                 Catch ex As Exception
                     MsgBox(ex.Message)
@@ -136,7 +132,7 @@ Partial Public Class F_Pipe
               trans As Transaction = Application.DocumentManager.MdiActiveDocument.Database.TransactionManager.StartTransaction()
             For k As Integer = 0 To grdPipe.SelectedRows.Count - 1
                 Try
-                    Dim conPipe As Pipe = DirectCast(trans.GetObject(CObj(grdPipe(colPIds.Index, grdPipe.SelectedRows(k).Index).Value), OpenMode.ForWrite, False, True), Pipe)
+                    Dim conPipe As Pipe = DirectCast(trans.GetObject(grdPipe(colPIds.Index, grdPipe.SelectedRows(k).Index).Value, OpenMode.ForWrite, False, True), Pipe)
                     Dim styleId As ObjectId = DirectCast(cmbPstyle.SelectedItem, CivilItem).Id
                     conPipe.StyleId = styleId
                 Catch ex As Exception
@@ -156,7 +152,7 @@ Partial Public Class F_Pipe
               trans As Transaction = Application.DocumentManager.MdiActiveDocument.Database.TransactionManager.StartTransaction()
             For k As Integer = 0 To grdStruct.SelectedRows.Count - 1
                 Try
-                    Dim conStruct As [Structure] = DirectCast(trans.GetObject(CObj(grdStruct(colSIDS.Index, grdStruct.SelectedRows(k).Index).Value), OpenMode.ForWrite, False, True), [Structure])
+                    Dim conStruct As [Structure] = DirectCast(trans.GetObject(grdStruct(colSIDS.Index, grdStruct.SelectedRows(k).Index).Value, OpenMode.ForWrite, False, True), [Structure])
                     Dim styleId As ObjectId = DirectCast(cmbSstyle.SelectedItem, CivilItem).Id
                     conStruct.StyleId = styleId
                     grdStruct(colSStyle.Index, grdStruct.SelectedRows(k).Index).Value = cmbSstyle.Text
@@ -237,7 +233,7 @@ Partial Public Class F_Pipe
         Using trans As Transaction = Application.DocumentManager.MdiActiveDocument.Database.TransactionManager.StartTransaction()
             For i As Integer = 0 To grdStruct.Rows.Count - 1
                 Try
-                    Dim K As [Structure] = DirectCast(trans.GetObject(CObj(grdStruct(colSIDS.Index, grdStruct.Rows(i).Index).Value), OpenMode.ForRead, False, True), [Structure])
+                    Dim K As [Structure] = DirectCast(trans.GetObject(grdStruct(colSIDS.Index, grdStruct.Rows(i).Index).Value, OpenMode.ForRead, False, True), [Structure])
                     ' Structures with the style "Угол" are left out of the export.
                     If K.StyleName <> "Угол" Then
                         ' A structure with no connected pipes throws here, before any of its
@@ -251,7 +247,7 @@ Partial Public Class F_Pipe
                         ' with no such pipe stay empty. dia ends up holding the last connected
                         ' pipe. With three pipes the fields are d0, d1, "", "" and then d2. With
                         ' one pipe all four are empty and d0 follows.
-                        For i2 As Integer = 0 To 3 Step 1
+                        For i2 As Integer = 0 To 3
                             If i2 < K.ConnectedPipesCount - 1 Then
                                 St = St & PipeDiametr(K.ConnectedPipe(i2)) & ";" 'dia
                                 dia = CInt(PipeDiametr(K.ConnectedPipe(i2 + 1)))
@@ -267,13 +263,13 @@ Partial Public Class F_Pipe
                         St = St & "False"
                         ' Exactly eight empty fields, so the fields after them keep their
                         ' positions.
-                        For i2 As Integer = 0 To 7 Step 1 '"", "", "Авт/Копия", "Справка", "", "", "", ""
+                        For i2 As Integer = 0 To 7 '"", "", "Авт/Копия", "Справка", "", "", "", ""
                             St = St & ";"
                         Next
                         'ВнутДиам
                         St = St & K.InnerDiameterOrWidth * 1000 & ";"
                         ' Exactly thirteen empty fields, so each record has the same field count.
-                        For i2 As Integer = 0 To 12 Step 1 '"", "", "Окраска", "Лоток", "Усети", "Разрезка.колец", "ПР-а обмаз", "Рис.раскладки", "Верхнее стр.", "Номер_Версии", "НеВключ.МКЭ", "Расчет_МКЭ0", "ПрименР-чет"
+                        For i2 As Integer = 0 To 12 '"", "", "Окраска", "Лоток", "Усети", "Разрезка.колец", "ПР-а обмаз", "Рис.раскладки", "Верхнее стр.", "Номер_Версии", "НеВключ.МКЭ", "Расчет_МКЭ0", "ПрименР-чет"
                             St = St & ";"
                         Next
                     End If
@@ -304,8 +300,8 @@ Partial Public Class F_Pipe
                 Try
                     Dim row As DataGridViewRow = grdStruct.Rows(i)  'Выделенная строка грида
                     If (row.Selected) Then
-                        Dim SquirrelId As ObjectId = CObj(row.Cells(colSIDS.Index).Value)
-                        Dim K As [Structure] = DirectCast(trans.GetObject(SquirrelId, OpenMode.ForWrite, False, True), [Structure])
+                        Dim structureId As ObjectId = row.Cells(colSIDS.Index).Value
+                        Dim K As [Structure] = DirectCast(trans.GetObject(structureId, OpenMode.ForWrite, False, True), [Structure])
                         ' With "К" this gives К1, К2 and so on for the selected rows.
                         row.Cells(colSPrim.Index).Value = s & CStr(a)
                         K.Description = s & CStr(a)

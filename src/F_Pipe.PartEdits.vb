@@ -150,23 +150,22 @@ Partial Public Class F_Pipe
                     Catch ex As Exception
                         Dim vrsSl
                         ' Only the first failure asks the user. Every later failure is treated as
-                        ' Ignore (5) without a dialog.
+                        ' Ignore without a dialog.
                         If oChangeSurfase = False Then
                             vrsSl = MsgBox(ex.Message, MsgBoxStyle.AbortRetryIgnore + MsgBoxStyle.Critical, "Заменить поверхность")
                             oChangeSurfase = True
                         Else
-                            vrsSl = 5
+                            vrsSl = MsgBoxResult.Ignore
                         End If
-                        ' The values are MsgBoxResult codes. Abort (3) stops the loop. Retry (4)
-                        ' only shows a hint and moves on to the next row without colouring it.
-                        ' Ignore (5) marks the row in ErrColor.
+                        ' Abort stops the loop. Retry only shows a hint and moves on to the next
+                        ' row without colouring it. Ignore marks the row in ErrColor.
                         Select Case vrsSl
-                            Case "3"
+                            Case MsgBoxResult.Abort
                                 MsgBox("Прервано пользователем")
                                 Exit For
-                            Case "4"
+                            Case MsgBoxResult.Retry
                                 MsgBox("Надо выбрать другую поверхность")
-                            Case "5"
+                            Case MsgBoxResult.Ignore
                                 grdPipe.SelectedRows(z).DefaultCellStyle.ForeColor = ErrColor
                                 grdPipe.SelectedRows(z).DefaultCellStyle.SelectionForeColor = ErrColor
                                 oChangeSurfase = True
@@ -271,12 +270,12 @@ Partial Public Class F_Pipe
                     ' both continue with the next row.
                     Dim vrsSl = MsgBox(ex.Message, MsgBoxStyle.AbortRetryIgnore + MsgBoxStyle.Critical, "Заменить поверхность")
                     Select Case vrsSl
-                        Case "3"
+                        Case MsgBoxResult.Abort
                             MsgBox("Прервано пользователем")
                             Exit For
-                        Case "4"
+                        Case MsgBoxResult.Retry
                             MsgBox("Надо выбрать другую поверхность")
-                        Case "5"
+                        Case MsgBoxResult.Ignore
                             MsgBox("Продолжить")
                     End Select
                 End Try

@@ -38,22 +38,22 @@ Partial Public Class F_Pipe
             End Try
 
             Dim pipeIdCollection As ObjectIdCollection = pipeNetwork.GetPipeIds
-            Dim pstructureIdCollection As ObjectIdCollection = pipeNetwork.GetStructureIds
+            Dim structureIdCollection As ObjectIdCollection = pipeNetwork.GetStructureIds
 
             lblStatus.Text = "Выбрана сеть - " & pipeNetwork.Name &
                 ", содержит труб - " & pipeIdCollection.Count &
-                " и колодцев - " & pstructureIdCollection.Count
+                " и колодцев - " & structureIdCollection.Count
 
             tsProgress.Visible = True
             tsProgress.Value = 0
-            tsProgress.Maximum = pstructureIdCollection.Count
+            tsProgress.Maximum = structureIdCollection.Count
 
             grdStruct.Rows.Clear()
 
             ' Rows were just cleared and are appended in collection order, so grid row i is
             ' collection item i.
-            For i As Integer = 0 To pstructureIdCollection.Count - 1
-                Dim acStru As [Structure] = tr.GetObject(pstructureIdCollection(i), OpenMode.ForRead, False, True)
+            For i As Integer = 0 To structureIdCollection.Count - 1
+                Dim acStru As [Structure] = tr.GetObject(structureIdCollection(i), OpenMode.ForRead, False, True)
                 grdStruct.Rows.Add()
                 grdStruct.Rows(i).HeaderCell.Value = Str(i + 1)
 
@@ -82,7 +82,7 @@ Partial Public Class F_Pipe
                 grdStruct.Item(colSY.Index, i).Value = FormatNumber(acStru.Position(1), 4, TriState.UseDefault, TriState.UseDefault, TriState.False)
                 grdStruct.Item(colSZ.Index, i).Value = FormatNumber(acStru.Position(2), 4, TriState.UseDefault, TriState.UseDefault, TriState.False)
                 ' Radians to whole degrees, for example 1.5708 gives 90.
-                grdStruct.Item(colSRotation.Index, i).Value = FormatNumber(180 * acStru.Rotation / 3.141592653589793, 0, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault)
+                grdStruct.Item(colSRotation.Index, i).Value = FormatNumber(180 * acStru.Rotation / Math.PI, 0, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault)
 
                 If acStru.RefAlignmentId <> ObjectId.Null Then
                     Dim acAlignment As Alignment = Nothing
@@ -191,9 +191,9 @@ Partial Public Class F_Pipe
 
             grdPipe.Rows.Clear()
 
-            Dim ff(1) As Single
-            ff(0) = 0
-            ff(1) = 0
+            Dim totalLength(1) As Single
+            totalLength(0) = 0
+            totalLength(1) = 0
 
             tsProgress.Value = 0
             ' Math.Max keeps Maximum at 0 for an empty network. The loop sets Value to at most
@@ -256,11 +256,11 @@ Partial Public Class F_Pipe
                                 ), 4, TriState.UseDefault, TriState.UseDefault, TriState.False)
                 ' Totals add the 4-decimal strings read back from the cells and are kept as
                 ' Single, so they carry about 7 significant digits.
-                ff(0) = ff(0) + grdPipe.Item(colPDlina2.Index, i).Value
+                totalLength(0) = totalLength(0) + grdPipe.Item(colPDlina2.Index, i).Value
                 grdPipe.Item(colDlina3.Index, i).Value = FormatNumber((
                                 ((acPipe.StartPoint(0) - acPipe.EndPoint(0)) ^ 2 + (acPipe.StartPoint(1) - acPipe.EndPoint(1)) ^ 2 + (acPipe.StartPoint(2) - acPipe.EndPoint(2)) ^ 2) ^ 0.5
                                 ), 4, TriState.UseDefault, TriState.UseDefault, TriState.False)
-                ff(1) = ff(1) + grdPipe.Item(colDlina3.Index, i).Value
+                totalLength(1) = totalLength(1) + grdPipe.Item(colDlina3.Index, i).Value
 
 
                 If acPipe.RefSurfaceId <> Nothing Then
@@ -293,7 +293,7 @@ Partial Public Class F_Pipe
 
             Next
 
-            lblStatus.Text = lblStatus.Text & ". 2D длина " & FormatNumber(ff(0), 2, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault) & ", 3D длина " & FormatNumber(ff(1), 2, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault)
+            lblStatus.Text = lblStatus.Text & ". 2D длина " & FormatNumber(totalLength(0), 2, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault) & ", 3D длина " & FormatNumber(totalLength(1), 2, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault)
 
             ' Nothing was opened for write, so committing only closes the transaction.
             tr.Commit()

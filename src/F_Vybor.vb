@@ -85,9 +85,6 @@ Public Class F_Vybor
 
 
                 Using tr As Transaction = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.Database.TransactionManager.StartTransaction
-                    Dim doc As CivilDocument = CivilApplication.ActiveDocument
-                    Dim networkids As ObjectIdCollection = doc.GetPipeNetworkIds()
-
                     Dim objectId As ObjectId = grdNetwork.Rows(r).Cells(2).Value
                     Dim oNetwork As Network = TryCast(tr.GetObject(objectId, OpenMode.ForRead), Network)
                     Dim structids As ObjectIdCollection = oNetwork.GetStructureIds()

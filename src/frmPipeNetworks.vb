@@ -23,22 +23,22 @@ Public Class frmPipeNetworks
             Dim db As Database = doc.Database
             Dim civDoc = Autodesk.Civil.ApplicationServices.CivilApplication.ActiveDocument
 
-            ' Получаем ID всех труб
-            Dim pipeIds As New List(Of ObjectId)()
+            ' Получаем ID всех сетей
+            Dim networkIdList As New List(Of ObjectId)()
             Using tx As Transaction = db.TransactionManager.StartTransaction()
                 Dim networkIds = civDoc.GetPipeNetworkIds()
                 For Each id As ObjectId In networkIds
-                    pipeIds.Add(id)
+                    networkIdList.Add(id)
                 Next
                 tx.Commit()
             End Using
 
             ' Сортируем по имени системы
-            Dim sortedPipeIds = pipeIds.OrderByDescending(Function(id) GetNetworkName(id)).ToList()
+            Dim sortedNetworkIds = networkIdList.OrderByDescending(Function(id) GetNetworkName(id)).ToList()
 
-            For Each pipeid In sortedPipeIds
+            For Each netId In sortedNetworkIds
                 Dim netItem As New ucPipeNetworkItem()
-                netItem.NetworkId = pipeid
+                netItem.NetworkId = netId
                 Panel1.Controls.Add(netItem)
                 netItem.Dock = DockStyle.Top
             Next

@@ -23,7 +23,7 @@ Public Class ucPipeNetworkItem
     ''' Stays Null until a structure family is chosen. GetOrCreateStructure throws while it is
     ''' Null.
     ''' </summary>
-    Private _StructFamilyId As ObjectId
+    Private _structFamilyId As ObjectId
     ''' <summary>
     ''' Stays Null until a pipe family is chosen. btnAddPipe_Click refuses to run while it is
     ''' Null.
@@ -123,7 +123,7 @@ Public Class ucPipeNetworkItem
 
         Dim selectedItem As ComboItem = TryCast(cboStructFamily.SelectedItem, ComboItem)
         If selectedItem Is Nothing Then Exit Sub
-        _StructFamilyId = selectedItem.Id
+        _structFamilyId = selectedItem.Id
         LoadStructSizes(selectedItem.Id)
     End Sub
 
@@ -232,7 +232,7 @@ Public Class ucPipeNetworkItem
     Private Function GetOrCreateStructure(net As Network, structureFamilyId As ObjectId, structureSizeId As ObjectId, pt As Point3d, tr As Transaction) As ObjectId
         ' Checks the field rather than the structureFamilyId parameter. Every caller passes the
         ' field.
-        If _StructFamilyId = ObjectId.Null Then
+        If _structFamilyId = ObjectId.Null Then
             Throw New System.Exception($"Не выбрано семейство колодцев")
         End If
         ' In drawing units. A point within 0.01 of an existing structure reuses that structure, so
@@ -281,7 +281,7 @@ Public Class ucPipeNetworkItem
             ' Exiting here disposes the transaction uncommitted, so nothing is added.
             If net Is Nothing Then Exit Sub
 
-            Dim sid2 As ObjectId = GetOrCreateStructure(net, _StructFamilyId, sizeItem.Id, sPt, tr)
+            GetOrCreateStructure(net, _structFamilyId, sizeItem.Id, sPt, tr)
             tr.Commit()
         End Using
     End Sub
@@ -365,9 +365,8 @@ Public Class ucPipeNetworkItem
         Dim per As PromptEntityResult = ed.GetEntity(peo)
         If per.Status <> PromptStatus.OK Then Exit Sub
 
-        Dim ari As Double = numDeth.Value
+        Dim depth As Double = numDeth.Value
         Dim db As Database = doc.Database
-        Dim stItem As ComboItem = TryCast(cboStructPart.SelectedItem, ComboItem)
         Using docLock = doc.LockDocument(),
               tr As Transaction = db.TransactionManager.StartTransaction()
             Dim net As Network = TryCast(tr.GetObject(_networkId, OpenMode.ForWrite), Network)
@@ -388,7 +387,7 @@ Public Class ucPipeNetworkItem
                 vertices.Add(pt3d)
 
                 ' Создаем колодец в этой точке
-                Dim stId As ObjectId = GetOrCreateStructure(net, _StructFamilyId, stItem.Id, pt3d, tr)
+                Dim stId As ObjectId = GetOrCreateStructure(net, _structFamilyId, struItem.Id, pt3d, tr)
                 ' structureIds(i) always pairs with vertices(i). The pipe loops below rely on this
                 ' index match.
                 structureIds.Add(stId)
@@ -402,8 +401,8 @@ Public Class ucPipeNetworkItem
 
                 ' Both ends are lowered by the same depth, so pipe slope follows the surface.
                 ' Surfaces 100.0 and 99.0 with depth 1.5 give inverts of 98.5 and 97.5.
-                Dim zA As Double = pta.Z - ari
-                Dim zB As Double = ptb.Z - ari
+                Dim zA As Double = pta.Z - depth
+                Dim zB As Double = ptb.Z - depth
                 Dim ptA3 As New Point3d(pta.X, pta.Y, zA)
                 Dim ptB3 As New Point3d(ptb.X, ptb.Y, zB)
 
@@ -429,8 +428,8 @@ Public Class ucPipeNetworkItem
                 Dim pta = vertices(vertices.Count - 1)
                 Dim ptb = vertices(0)
 
-                Dim zA As Double = pta.Z - ari
-                Dim zB As Double = ptb.Z - ari
+                Dim zA As Double = pta.Z - depth
+                Dim zB As Double = ptb.Z - depth
                 Dim ptA3 As New Point3d(pta.X, pta.Y, zA)
                 Dim ptB3 As New Point3d(ptb.X, ptb.Y, zB)
 
@@ -475,8 +474,8 @@ Public Class ucPipeNetworkItem
 
             Dim structures As ObjectIdCollection = net.GetStructureIds()
             For Each s In structures
-                Dim pid As ObjectId = CType(s, ObjectId)
-                Dim ss As Autodesk.Aec.DatabaseServices.Entity = TryCast(tr.GetObject(pid, OpenMode.ForWrite), Autodesk.Aec.DatabaseServices.Entity)
+                Dim sid As ObjectId = CType(s, ObjectId)
+                Dim ss As Autodesk.Aec.DatabaseServices.Entity = TryCast(tr.GetObject(sid, OpenMode.ForWrite), Autodesk.Aec.DatabaseServices.Entity)
                 If ss IsNot Nothing Then ss.Erase()
             Next
 

@@ -171,7 +171,7 @@ Public Class NetworkToolsTests
             combo("cboStructFamily").SelectedIndex = 0
             Assert.Equal("PVC 200", combo("cboPipePart").Text)
             Assert.Equal("MH 1000", combo("cboStructPart").Text)
-            Assert.Equal({fam(&H51), fam(&H53)}, {Member(item, "_pipeFamilyId"), Member(item, "_StructFamilyId")})
+            Assert.Equal({fam(&H51), fam(&H53)}, {Member(item, "_pipeFamilyId"), Member(item, "_structFamilyId")})
         End Using
     End Sub
 
