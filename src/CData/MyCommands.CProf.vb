@@ -13,8 +13,8 @@ Partial Public Class MyCommands
     Public Sub CProf()
         If MyPlugin.IsAuthorized Then
             ' The form opens modelessly, so the command ends while the form stays open.
-            Dim SOFD As New F_Profil
-            Autodesk.AutoCAD.ApplicationServices.Application.ShowModelessDialog(SOFD)
+            Dim form As New F_Profil
+            Autodesk.AutoCAD.ApplicationServices.Application.ShowModelessDialog(form)
         Else
             System.Windows.MessageBox.Show("Приятно что знаете команды, но активировать прийдётся.", vbOKOnly + vbInformation)
         End If

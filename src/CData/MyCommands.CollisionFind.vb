@@ -17,8 +17,8 @@ Partial Public Class MyCommands
         If MyPlugin.IsAuthorized Then
             ' The form opens modelessly, so the command returns at once and the form stays open
             ' while the user keeps working in the drawing.
-            Dim SOFD As New F_Collisions
-            Autodesk.AutoCAD.ApplicationServices.Application.ShowModelessDialog(SOFD)
+            Dim form As New F_Collisions
+            Autodesk.AutoCAD.ApplicationServices.Application.ShowModelessDialog(form)
         Else
             System.Windows.MessageBox.Show("Приятно что знаете команды, но активировать прийдётся.", vbOKOnly + vbInformation)
         End If

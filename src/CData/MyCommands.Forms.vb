@@ -21,8 +21,8 @@ Partial Public Class MyCommands
     Public Sub CData()
         ' Начало основного кода после проверки активности
         If MyPlugin.IsAuthorized Then
-            Dim SOFD As New F_Pipe
-            Autodesk.AutoCAD.ApplicationServices.Application.ShowModelessDialog(SOFD)
+            Dim form As New F_Pipe
+            Autodesk.AutoCAD.ApplicationServices.Application.ShowModelessDialog(form)
         Else
             System.Windows.MessageBox.Show("Приятно что знаете команды, но активировать прийдётся.", vbOKOnly + vbInformation)
         End If
@@ -33,8 +33,8 @@ Partial Public Class MyCommands
         ' Начало основного кода после проверки активности
         If MyPlugin.IsAuthorized Then
             ' The form opens modelessly, so the command ends while the form stays open.
-            Dim SOFD As New F_Align
-            Autodesk.AutoCAD.ApplicationServices.Application.ShowModelessDialog(SOFD)
+            Dim form As New F_Align
+            Autodesk.AutoCAD.ApplicationServices.Application.ShowModelessDialog(form)
         Else
             System.Windows.MessageBox.Show("Приятно что знаете команды, но активировать прийдётся.", vbOKOnly + vbInformation)
         End If
@@ -45,8 +45,8 @@ Partial Public Class MyCommands
         ' Начало основного кода после проверки активности
         If MyPlugin.IsAuthorized Then
             ' The form opens modelessly, so the command ends while the form stays open.
-            Dim SOFD As New F_Vybor
-            Autodesk.AutoCAD.ApplicationServices.Application.ShowModelessDialog(SOFD)
+            Dim form As New F_Vybor
+            Autodesk.AutoCAD.ApplicationServices.Application.ShowModelessDialog(form)
         Else
             System.Windows.MessageBox.Show("Приятно что знаете команды, но активировать прийдётся.", vbOKOnly + vbInformation)
         End If
@@ -57,8 +57,8 @@ Partial Public Class MyCommands
         ' Начало основного кода после проверки активности
         If MyPlugin.IsAuthorized Then
             ' The form opens modelessly, so the command ends while the form stays open.
-            Dim SOFD As New frmPipeNetworks
-            Autodesk.AutoCAD.ApplicationServices.Application.ShowModelessDialog(SOFD)
+            Dim form As New frmPipeNetworks
+            Autodesk.AutoCAD.ApplicationServices.Application.ShowModelessDialog(form)
         Else
             System.Windows.MessageBox.Show("Приятно что знаете команды, но активировать прийдётся.", vbOKOnly + vbInformation)
         End If
